@@ -326,7 +326,7 @@ Public Class cssAC
     ''' <summary>
     ''' Omitted optional arguments reach the command object as zero values of their types.
     ''' </summary>
-    Public Sub FunctionAdd([Function] As ifcCI.eFunction, Optional Pin As ifcCI.ePin = Nothing, Optional State As ifcCI.eState = Nothing, Optional Timeout As UInteger = Nothing)
+    Public Sub FunctionAdd([Function] As ifcCI.eFunction, Optional Pin As ifcCI.ePin = Nothing, Optional State As ifcCI.eState = Nothing, Optional Timeout As UInteger = Nothing) Implements ifcCI.FunctionAdd
         Try
             Select Case MyProtocol
                 Case eProtocol.NATIVE
@@ -342,7 +342,7 @@ Public Class cssAC
             Throw New Exception("Class cssAC: Sub FunctionAdd" + vbCrLf + ex.Message)
         End Try
     End Sub
-    Public Sub FunctionClear()
+    Public Sub FunctionClear() Implements ifcCI.FunctionClear
         Try
             Select Case MyProtocol
                 Case eProtocol.NATIVE
@@ -356,7 +356,7 @@ Public Class cssAC
             Throw New Exception("Class cssAC: Sub FunctionClear" + vbCrLf + ex.Message)
         End Try
     End Sub
-    Public Sub Open(ByVal PortName As String, ByVal BaudRate As Integer, ByVal DataBits As Integer, ByVal Parity As Parity, ByVal StopBits As StopBits)
+    Public Sub Open(ByVal PortName As String, ByVal BaudRate As Integer, ByVal DataBits As Integer, ByVal Parity As Parity, ByVal StopBits As StopBits) Implements ifcCI.Open
         Try
             Select Case MyProtocol
                 Case eProtocol.NATIVE
@@ -370,7 +370,7 @@ Public Class cssAC
             Throw New Exception("Class cssAC: Sub Open" + vbCrLf + ex.Message)
         End Try
     End Sub
-    Public Sub Close()
+    Public Sub Close() Implements ifcCI.Close
         Try
             Select Case MyProtocol
                 Case eProtocol.NATIVE
@@ -725,6 +725,9 @@ Public Class cssAC
             Throw New Exception("Class cssAC: Sub CMD_17" + vbCrLf + ex.Message)
         End Try
     End Sub
+    Public Enum eCommand
+        CMD_07 = 7
+    End Enum
     Public Enum eProtocol
         NATIVE = 0
         MODBUS = 1

@@ -1197,8 +1197,8 @@ Public Class cssACM
         '---------------------------------------
         AC = New cssAC(ComTimeout, RetryTotal, CommsDelay, Protocol)
         AC.Open(Me.PortName, Me.BaudRate, Me.DataBits, Me.Parity, Me.StopBits)
-        ' Autoscan is added with a timeout of 100.
-        AC.FunctionAdd(ifcCI.eFunction.Autoscan, Nothing, Nothing, 100)
+        ' The WRITE step is added with a timeout of 100.
+        AC.FunctionAdd(ifcCI.eFunction.WRITE, Nothing, Nothing, 100)
         'Starts WakeupTimer
         '--------------------
         WakeupTimer.Interval = WakeupInterval

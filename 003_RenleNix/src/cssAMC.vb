@@ -161,7 +161,7 @@ Public Class cssAMC
     ''' <summary>
     ''' Omitted Pin and State arrive as Nothing, which for an enum is its zero value.
     ''' </summary>
-    Public Sub FunctionAdd(ByVal [Function] As ifcCI.eFunction, Optional ByVal Pin As ifcCI.ePin = Nothing, Optional ByVal State As ifcCI.eState = Nothing, Optional ByVal Timeout As UInteger = 0)
+    Public Sub FunctionAdd(ByVal [Function] As ifcCI.eFunction, Optional ByVal Pin As ifcCI.ePin = Nothing, Optional ByVal State As ifcCI.eState = Nothing, Optional ByVal Timeout As UInteger = 0) Implements ifcCI.FunctionAdd
         Try
             AMP.FunctionAdd([Function], Pin, State, Timeout)
         Catch ex As System.Exception
@@ -171,7 +171,7 @@ Public Class cssAMC
         End Try
     End Sub
 
-    Public Sub FunctionClear()
+    Public Sub FunctionClear() Implements ifcCI.FunctionClear
         Try
             AMP.FunctionClear()
         Catch ex As System.Exception
@@ -179,7 +179,7 @@ Public Class cssAMC
         End Try
     End Sub
 
-    Public Sub Open(ByVal PortName As String, ByVal BaudRate As Integer, ByVal DataBits As Integer, ByVal Parity As System.IO.Ports.Parity, ByVal StopBits As System.IO.Ports.StopBits)
+    Public Sub Open(ByVal PortName As String, ByVal BaudRate As Integer, ByVal DataBits As Integer, ByVal Parity As System.IO.Ports.Parity, ByVal StopBits As System.IO.Ports.StopBits) Implements ifcCI.Open
         Try
             AMP.Open(PortName, BaudRate, DataBits, Parity, StopBits)
         Catch ex As System.Exception
@@ -187,7 +187,7 @@ Public Class cssAMC
         End Try
     End Sub
 
-    Public Sub Close()
+    Public Sub Close() Implements ifcCI.Close
         Try
             AMP.Close()
         Catch ex As System.Exception

@@ -3,7 +3,8 @@ Imports Microsoft.VisualBasic.DateAndTime
 Imports Microsoft.VisualBasic.Strings
 Imports System.Runtime.InteropServices
 Imports System.Text.Encoding
-Imports System.Threading
+Imports Thread = System.Threading.Thread
+Imports ThreadPriority = System.Threading.ThreadPriority
 
 ''' <summary>
 ''' Serial port wrapper. Direct calls act on the calling thread, while queued steps run on a
@@ -14,15 +15,17 @@ Public Class cssCI : Implements ifcCI : Implements IDisposable
     Public Event OnRead(ByVal PortName As String, ByVal Buffer() As Byte, ByVal TimeStamp As Double) Implements ifcCI.OnRead
     Public Event OnSet(ByVal PortName As String, ByVal Pin As ePin, ByVal State As eState, ByVal TimeStamp As Double) Implements ifcCI.OnSet
     Public Event OnGet(ByVal PortName As String, ByVal Pin As ePin, ByVal State As eState, ByVal TimeStamp As Double) Implements ifcCI.OnGet
-    Public Event OnBusy(ByVal PortName As String, ByVal Message As String) Implements ifcCI.OnBusy
-    Public Event OnIdle(ByVal PortName As String, ByVal Message As String) Implements ifcCI.OnIdle
-    Public Event OnTimeout(ByVal PortName As String, ByVal Message As String) Implements ifcCI.OnTimeout
+    Public Event OnBusy(ByVal PortName As String) Implements ifcCI.OnBusy
+    Public Event OnIdle(ByVal PortName As String) Implements ifcCI.OnIdle
+    Public Event OnTimeout(ByVal PortName As String) Implements ifcCI.OnTimeout
     Public Event OnException(ByVal PortName As String, ByVal Exception As Exception) Implements ifcCI.OnException
 
     Private IsDisposed As Boolean = False
 
     Private WithEvents SerialPort As New System.IO.Ports.SerialPort()
     Private WithEvents ComTimeout As New System.Timers.Timer()
+    ' Mono never raises DataReceived, so this timer runs its handler while a read is pending.
+    Private WithEvents DataPoll As New System.Timers.Timer(2)
     Private WriteBuffer As Byte() = Nothing
     Private ReadBuffer As Byte() = Nothing
     ''' <summary>
@@ -60,6 +63,10 @@ Public Class cssCI : Implements ifcCI : Implements IDisposable
         Catch ex As Exception
             RaiseEvent OnException(SerialPort.PortName, New Exception("Class cssCI: Sub SerialPort_DataReceived" & Chr(13) & Chr(10) & ex.Message))
         End Try
+    End Sub
+
+    Private Sub DataPoll_Elapsed(ByVal source As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles DataPoll.Elapsed
+        If ReadLength > 0 AndAlso SerialPort.IsOpen AndAlso SerialPort.BytesToRead > 0 Then SerialPort_DataReceived(SerialPort, Nothing)
     End Sub
 
     Private Sub DataTimeout_Elapsed(ByVal source As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles ComTimeout.Elapsed
@@ -332,6 +339,7 @@ Public Class cssCI : Implements ifcCI : Implements IDisposable
             SerialPort.Parity = Parity
             SerialPort.StopBits = StopBits
             SerialPort.Open()
+            DataPoll.Start()
         Catch ex As Exception
             Throw New Exception("Class cssCI: Sub Open" & Chr(13) & Chr(10) & ex.Message)
         End Try
@@ -349,7 +357,7 @@ Public Class cssCI : Implements ifcCI : Implements IDisposable
         End Try
     End Sub
 
-    Public Sub Write(ByVal Buffer() As Byte, ByVal Count As Integer) Implements ifcCI.Write
+    Public Sub Write(ByVal Buffer() As Byte, ByVal Count As Integer)
         Dim i As Integer
         Dim WriteThread As Thread
         Try
@@ -373,7 +381,7 @@ Public Class cssCI : Implements ifcCI : Implements IDisposable
     ''' <summary>
     ''' UInt32.MaxValue is the read-all value for ReadLength.
     ''' </summary>
-    Public Sub ReadExisting(Optional ByVal Timeout As UInt32 = Nothing) Implements ifcCI.ReadExisting
+    Public Sub ReadExisting(Optional ByVal Timeout As UInt32 = Nothing)
         Try
             Read(UInt32.MaxValue, Timeout)
         Catch ex As Exception
@@ -381,7 +389,7 @@ Public Class cssCI : Implements ifcCI : Implements IDisposable
         End Try
     End Sub
 
-    Public Sub Read(ByVal Count As UInt32, Optional ByVal Timeout As UInt32 = Nothing) Implements ifcCI.Read
+    Public Sub Read(ByVal Count As UInt32, Optional ByVal Timeout As UInt32 = Nothing)
         Try
             ' Only one read may be pending at a time. A Count of 0 leaves ReadLength at 0, so
             ' DataReceived ignores incoming data.
@@ -400,7 +408,7 @@ Public Class cssCI : Implements ifcCI : Implements IDisposable
         End Try
     End Sub
 
-    Public Sub [Set](ByVal Pin As ePin, ByVal State As eState) Implements ifcCI.Set
+    Public Sub [Set](ByVal Pin As ePin, ByVal State As eState)
         Try
             ExecuteFunctionSET(Pin, State)
         Catch ex As Exception
@@ -412,7 +420,7 @@ Public Class cssCI : Implements ifcCI : Implements IDisposable
     ''' This blocks the caller for up to Timeout ms. Unlike FunctionAdd, it applies no range
     ''' check to Timeout.
     ''' </summary>
-    Public Sub [Get](ByVal Pin As ePin, ByVal State As eState, ByVal Timeout As UInt32) Implements ifcCI.Get
+    Public Sub [Get](ByVal Pin As ePin, ByVal State As eState, ByVal Timeout As UInt32)
         Try
             ExecuteFunctionGET(Pin, State, Timeout)
         Catch ex As Exception
@@ -420,7 +428,7 @@ Public Class cssCI : Implements ifcCI : Implements IDisposable
         End Try
     End Sub
 
-    Public Sub Flush() Implements ifcCI.Flush
+    Public Sub Flush()
         Try
             SerialPort.ReadExisting()   'Clear serial port read buffer
             ReDim ReadBuffer(-1)        'Clear stored data on object buffer
@@ -431,7 +439,7 @@ Public Class cssCI : Implements ifcCI : Implements IDisposable
         End Try
     End Sub
 
-    Public Sub Delay(ByVal Timeout As UInt32) Implements ifcCI.Delay
+    Public Sub Delay(ByVal Timeout As UInt32)
         Try
             ExecuteFunctionDELAY(Timeout)
         Catch ex As Exception

@@ -6,7 +6,6 @@ Option Explicit On
 Imports System
 Imports System.IO.Ports
 
-Imports COM_Interface.ifcCI
 
 #End Region
 

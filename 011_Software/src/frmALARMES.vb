@@ -218,7 +218,7 @@ Public Class frmALARMES
         Me.bsMaster, _
         "T007_S_NOME", _
         50, _
-        cssME.eMaskType.Supervised_Text, _
+        cssME.eMaskType.Alphanumeric, _
         cssEE.eEnablingType.Supervised_EnableDisable)
 
         ' TextBox2 has no binding; it only holds the master search text.
@@ -227,7 +227,7 @@ Public Class frmALARMES
         Nothing, _
         Nothing, _
         50, _
-        cssME.eMaskType.Supervised_Text, _
+        cssME.eMaskType.Alphanumeric, _
         cssEE.eEnablingType.Supervised_SearchField)
 
     End Sub
@@ -239,7 +239,7 @@ Public Class frmALARMES
         Me.bsDetail, _
         "T008_S_NOME", _
         50, _
-        cssME.eMaskType.Supervised_Text, _
+        cssME.eMaskType.Alphanumeric, _
         cssEE.eEnablingType.Supervised_SaveCancel)
 
         ' The combo is not data bound; its value is moved to and from T009_I_CODIGO in code.
@@ -252,7 +252,7 @@ Public Class frmALARMES
         Me.bsDetail, _
         "T008_S_DESCRICAO_CURTA", _
         50, _
-        cssME.eMaskType.Supervised_Text, _
+        cssME.eMaskType.Alphanumeric, _
         cssEE.eEnablingType.Supervised_SaveCancel)
 
         ' The long description is given a limit of 500, while the other text fields get 50.
@@ -261,7 +261,7 @@ Public Class frmALARMES
         Me.bsDetail, _
         "T008_S_DESCRICAO_LONGA", _
         500, _
-        cssME.eMaskType.Supervised_Text, _
+        cssME.eMaskType.Alphanumeric, _
         cssEE.eEnablingType.Supervised_SaveCancel)
 
         cceMasterDetail.AddSupervisedTextBox( _
@@ -269,7 +269,7 @@ Public Class frmALARMES
        Nothing, _
        Nothing, _
        50, _
-       cssME.eMaskType.Supervised_Text, _
+       cssME.eMaskType.Alphanumeric, _
        cssEE.eEnablingType.Supervised_SearchField)
 
     End Sub

@@ -1,4 +1,3 @@
-Imports COM_Interface.ifcCI
 Imports SolreLix.cssAC
 Imports FenvaRio.cssACM
 
@@ -151,7 +150,7 @@ Public Class frmAMC
             Controls_Enabled(True)
 
             'Iniciar o Aplicativo Antron ACM
-            AC = New SolreLix.cssAC(250, 2, 10, SolreLix.cssAC.eProtocol.Standard)
+            AC = New SolreLix.cssAC(250, 2, 10, SolreLix.cssAC.eProtocol.MODBUS)
 
         Catch ex As Exception
             MsgBox("Class frmAMC: Sub frmAMC_Load" & vbNewLine & ex.Message, MsgBoxStyle.Critical, Me.Text)
@@ -269,43 +268,43 @@ Public Class frmAMC
             ' to these eSequence values. Any entry added to the list also needs a case here.
             Select Case ComboBox9.SelectedIndex
                 Case 0
-                    Sequence = eSequence._000
+                    Sequence = eSequence.A
                 Case 1
-                    Sequence = eSequence._001
+                    Sequence = eSequence.A5
                 Case 2
-                    Sequence = eSequence._010
+                    Sequence = eSequence.R8
                 Case 3
-                    Sequence = eSequence._011
+                    Sequence = eSequence.R10
                 Case 4
-                    Sequence = eSequence._100
+                    Sequence = eSequence.M
                 Case 5
-                    Sequence = eSequence._101
+                    Sequence = eSequence.M5
                 Case 6
-                    Sequence = eSequence._110
+                    Sequence = eSequence.F1_A
                 Case 7
-                    Sequence = eSequence._111
+                    Sequence = eSequence.SISTEM_F
                 Case 8
-                    Sequence = eSequence._1000
+                    Sequence = eSequence.A5M
                 Case 9
-                    Sequence = eSequence._1001
+                    Sequence = eSequence.MM
                 Case 10
-                    Sequence = eSequence._1010
+                    Sequence = eSequence.R8S
                 Case 11
-                    Sequence = eSequence._1011
+                    Sequence = eSequence.A5MC
                 Case 12
-                    Sequence = eSequence._1100
+                    Sequence = eSequence.A5MP
                 Case 13
-                    Sequence = eSequence._1101
+                    Sequence = eSequence.R8E
                 Case 14
-                    Sequence = eSequence._1110
+                    Sequence = eSequence.R8I
             End Select
 
             Dim Oscillator As eOscillator
             Select Case ComboBox10.SelectedIndex
                 Case 0 'Disable
-                    Oscillator = eOscillator.Disable
+                    Oscillator = eOscillator.Disabled
                 Case 1 'Enable
-                    Oscillator = eOscillator.Enable
+                    Oscillator = eOscillator.Enabled
             End Select
 
             Dim Address As Byte

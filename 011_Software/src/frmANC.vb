@@ -3,7 +3,6 @@ Imports System.Data
 Imports Database_Interface
 Imports SolreLix
 Imports SolreLix.cssAC
-Imports COM_Interface.ifcCI
 
 ''' <summary>
 ''' Bench form holding serial settings, a step list added to AC on connect, hex command parameters,
@@ -158,7 +157,7 @@ Public Class frmANC
             Controls_Enabled(True)
 
             ' Create a new AC class instance
-            AC = New cssAC(250, 2, 10, eProtocol.RS232) ' Instance new AC class
+            AC = New cssAC(250, 2, 10, eProtocol.NATIVE) ' Instance new AC class
 
         Catch ex As Exception : MsgBox("Class frmANC: Sub frmANC_Load" & vbCrLf & ex.Message, vbCritical, Text) : End Try
     End Sub
@@ -236,7 +235,7 @@ Public Class frmANC
             ' Timer is seconds since midnight. Each log line prints 1000 * (CommTimer -
             ' StartTimer) with format 00000.00000000, so a difference of 0.0125 shows as
             ' 00012.50000000.
-            StartTimer = Timer
+            StartTimer = Microsoft.VisualBasic.DateAndTime.Timer
 
             ' Each of these hex fields has MaxLength 2, so the value is at most FF = 255 and fits
             ' the Byte.
@@ -249,27 +248,27 @@ Public Class frmANC
             Dim SEQU As eSequence
             ' Index n maps to SequenceN. ComboBox9 is loaded with exactly 15 entries, 0 to 14.
             Select Case ComboBox9.SelectedIndex
-                Case 0 : SEQU = eSequence.Sequence0
-                Case 1 : SEQU = eSequence.Sequence1
-                Case 2 : SEQU = eSequence.Sequence2
-                Case 3 : SEQU = eSequence.Sequence3
-                Case 4 : SEQU = eSequence.Sequence4
-                Case 5 : SEQU = eSequence.Sequence5
-                Case 6 : SEQU = eSequence.Sequence6
-                Case 7 : SEQU = eSequence.Sequence7
-                Case 8 : SEQU = eSequence.Sequence8
-                Case 9 : SEQU = eSequence.Sequence9
-                Case 10 : SEQU = eSequence.Sequence10
-                Case 11 : SEQU = eSequence.Sequence11
-                Case 12 : SEQU = eSequence.Sequence12
-                Case 13 : SEQU = eSequence.Sequence13
-                Case 14 : SEQU = eSequence.Sequence14
+                Case 0 : SEQU = eSequence.A
+                Case 1 : SEQU = eSequence.A5
+                Case 2 : SEQU = eSequence.R8
+                Case 3 : SEQU = eSequence.R10
+                Case 4 : SEQU = eSequence.M
+                Case 5 : SEQU = eSequence.M5
+                Case 6 : SEQU = eSequence.F1_A
+                Case 7 : SEQU = eSequence.SISTEM_F
+                Case 8 : SEQU = eSequence.A5M
+                Case 9 : SEQU = eSequence.MM
+                Case 10 : SEQU = eSequence.R8S
+                Case 11 : SEQU = eSequence.A5MC
+                Case 12 : SEQU = eSequence.A5MP
+                Case 13 : SEQU = eSequence.R8E
+                Case 14 : SEQU = eSequence.R8I
             End Select
 
             Dim OSCI As eOscillator
             Select Case ComboBox10.SelectedIndex
-                Case 0 : OSCI = eOscillator.Int
-                Case 1 : OSCI = eOscillator.Ext
+                Case 0 : OSCI = eOscillator.Enabled
+                Case 1 : OSCI = eOscillator.Disabled
             End Select
 
             Dim ADDR As Byte = System.Convert.ToInt32(TextBox7.Text, 16)

@@ -81,7 +81,7 @@ Public Class frmCONFIGURACOES
 
 #Region "Master controls routine"
     Private Sub InitMasterControlsEvent() Handles Me.InitMasterControls
-        cceMaster.AddSupervisedTextBox(TextBox1, bsMaster, "T011_S_COMPANY", 250, Mask_Engine.cssME.eMaskType.String_IgnoreCase, Enabling_Engine.cssEE.eEnablingType.OnlyEnabling)
+        cceMaster.AddSupervisedTextBox(TextBox1, bsMaster, "T011_S_COMPANY", 250, Mask_Engine.cssME.eMaskType.Alphanumeric, Enabling_Engine.cssEE.eEnablingType.OnlyEnabling)
         cceMaster.AddSupervisedControl(CheckBox1, Enabling_Engine.cssEE.eEnablingType.OnlyEnabling)
         cceMaster.AddSupervisedControl(CheckBox2, Enabling_Engine.cssEE.eEnablingType.OnlyEnabling)
 

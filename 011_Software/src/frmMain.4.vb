@@ -9,7 +9,6 @@ Partial Public Class frmMain
 
     'Override Abstract Class callbacks
 
-    Private Delegate Sub RearmAlarm_Delegate(ByVal Announcer As Byte)
     Private Sub Supervisory_OnRearmAlarm(ByVal Announcer As Byte) Handles Supervisory.OnRearmAlarm
         Try
             Dim RearmAlarmDelegate As New RearmAlarm_Delegate(AddressOf RearmAlarm)
@@ -26,7 +25,6 @@ Partial Public Class frmMain
         End Try
     End Sub
 
-    Private Delegate Sub AcknowledgeBuzzer_Delegate(ByVal Announcer As Byte)
     Private Sub Supervisory_OnAcknowledgeBuzzer(ByVal Announcer As Byte) Handles Supervisory.OnAcknowledgeBuzzer
         Try
             Dim AcknowledgeBuzzerDelegate As New AcknowledgeBuzzer_Delegate(AddressOf AcknowledgeBuzzer)
@@ -106,8 +104,6 @@ Partial Public Class frmMain
 
     'Supervisory
 
-    Private Declare Auto Function FindWindow Lib "user32" (ByVal lpClassName As String, ByVal lpWindowName As String) As IntPtr
-    Public Declare Auto Function SendMessage Lib "user32" Alias "SendMessage" (ByVal hWnd As IntPtr, ByVal Msg As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Integer
     Private Sub SendMessage(ByVal Window As String, ByVal Message As Integer, ByVal Announcer As Byte, ByVal LogicalState As Byte)
         ' Announcer-level states are sent with alarm byte 0.
         Me.SendMessage(Window, Message, Announcer, 0, LogicalState)
@@ -153,7 +149,7 @@ Partial Public Class frmMain
         Try
             ' Same message number as alarm states; logical state 0 marks the announcer offline.
             SendMessage("Placar Eletrônico - Execução", &H2710, Announcer, 0)
-            Supervisory.UpdateAnnouncerState(Announcer, cssAnnouncer.eAnnouncerState.Off)
+            Supervisory.UpdateAnnouncerState(Announcer, cssAnnouncer.eAnnouncerState.Offline)
         Catch ex As Exception
             Try
                 MsgBox("Class frmMain: Sub AnnouncerOffline" & vbNewLine & ex.Message, MsgBoxStyle.Critical, Me.Text)
@@ -166,7 +162,7 @@ Partial Public Class frmMain
         Try
             ' Logical state 1 marks the announcer online.
             SendMessage("Placar Eletrônico - Execução", &H2710, Announcer, 1)
-            Supervisory.UpdateAnnouncerState(Announcer, cssAnnouncer.eAnnouncerState.On)
+            Supervisory.UpdateAnnouncerState(Announcer, cssAnnouncer.eAnnouncerState.Online)
         Catch ex As Exception
             Try
                 MsgBox("Class frmMain: Sub AnnouncerOnline" & vbNewLine & ex.Message, MsgBoxStyle.Critical, Me.Text)
@@ -177,7 +173,7 @@ Partial Public Class frmMain
 
     Private Sub BuzzerOff(ByVal Announcer As Byte)
         Try
-            Supervisory.UpdateAnnouncerBuzzer(Announcer, cssAnnouncer.eBuzzerState.Deactivated)
+            Supervisory.UpdateAnnouncerBuzzer(Announcer, cssAnnouncer.eBuzzerState.Off)
         Catch ex As Exception
             Try
                 MsgBox("Class frmMain: Sub BuzzerOff" & vbNewLine & ex.Message, MsgBoxStyle.Critical, Me.Text)
@@ -188,7 +184,7 @@ Partial Public Class frmMain
 
     Private Sub BuzzerOn(ByVal Announcer As Byte)
         Try
-            Supervisory.UpdateAnnouncerBuzzer(Announcer, cssAnnouncer.eBuzzerState.Activated)
+            Supervisory.UpdateAnnouncerBuzzer(Announcer, cssAnnouncer.eBuzzerState.On)
         Catch ex As Exception
             Try
                 MsgBox("Class frmMain: Sub BuzzerOn" & vbNewLine & ex.Message, MsgBoxStyle.Critical, Me.Text)
@@ -201,12 +197,12 @@ Partial Public Class frmMain
 
     Private Sub UpdateAlarmPolarity(ByVal Announcer As Byte, ByVal Alarm As Byte, ByVal Polarity As cssACM.ePolarity)
         Try
-            ' NC maps to NonInverted and NO to Inverted. Any other polarity leaves the input type
+            ' NO maps to NO and NC to NC. Any other polarity leaves the input type
             ' unchanged.
             If Polarity = cssACM.ePolarity.NC Then
-                Supervisory.UpdateAlarmInputType(Announcer, Alarm, cssAlarm.ePolarity.NonInverted)
+                Supervisory.UpdateAlarmInputType(Announcer, Alarm, cssAlarm.ePolarity.NC)
             ElseIf Polarity = cssACM.ePolarity.NO Then
-                Supervisory.UpdateAlarmInputType(Announcer, Alarm, cssAlarm.ePolarity.Inverted)
+                Supervisory.UpdateAlarmInputType(Announcer, Alarm, cssAlarm.ePolarity.NO)
             End If
         Catch ex As Exception
             Try
@@ -317,14 +313,14 @@ Partial Public Class frmMain
     Private Sub UpdateLEDState(ByVal Announcer As Byte, ByVal Alarm As Byte, ByVal LEDState As cssACM.eLEDState)
         Try
             ' Only these four LED states are mapped; others leave the LED state unchanged.
-            If LEDState = cssACM.eLEDState.Steady Then
-                Supervisory.UpdateAlarmLedState(Announcer, Alarm, cssAlarm.eLedState.Steady)
-            ElseIf LEDState = cssACM.eLEDState.Pult Then
-                Supervisory.UpdateAlarmLedState(Announcer, Alarm, cssAlarm.eLedState.Pulsate)
-            ElseIf LEDState = cssACM.eLEDState.RoundSlow Then
-                Supervisory.UpdateAlarmLedState(Announcer, Alarm, cssAlarm.eLedState.Flashing)
-            ElseIf LEDState = cssACM.eLEDState.RoundFast Then
-                Supervisory.UpdateAlarmLedState(Announcer, Alarm, cssAlarm.eLedState.Vibration)
+            If LEDState = cssACM.eLEDState.On Then
+                Supervisory.UpdateAlarmLedState(Announcer, Alarm, cssAlarm.eLedState.On)
+            ElseIf LEDState = cssACM.eLEDState.Off Then
+                Supervisory.UpdateAlarmLedState(Announcer, Alarm, cssAlarm.eLedState.Off)
+            ElseIf LEDState = cssACM.eLEDState.BlinkSlow Then
+                Supervisory.UpdateAlarmLedState(Announcer, Alarm, cssAlarm.eLedState.T500)
+            ElseIf LEDState = cssACM.eLEDState.BlinkFast Then
+                Supervisory.UpdateAlarmLedState(Announcer, Alarm, cssAlarm.eLedState.T100)
             End If
         Catch ex As Exception
             Try
@@ -353,9 +349,9 @@ Partial Public Class frmMain
     Private Sub UpdateInputState(ByVal Announcer As Byte, ByVal Alarm As Byte, ByVal InputState As cssACM.ePower)
         Try
             If InputState = cssACM.ePower.On Then
-                Supervisory.UpdateAlarmInputState(Announcer, Alarm, cssAlarm.eInputState.Active)
+                Supervisory.UpdateAlarmInputState(Announcer, Alarm, cssAlarm.eInputState.On)
             ElseIf InputState = cssACM.ePower.Off Then
-                Supervisory.UpdateAlarmInputState(Announcer, Alarm, cssAlarm.eInputState.Inactive)
+                Supervisory.UpdateAlarmInputState(Announcer, Alarm, cssAlarm.eInputState.Off)
             End If
         Catch ex As Exception
             Try
@@ -423,7 +419,7 @@ Partial Public Class frmMain
 
     Private Sub ActivateLedTest(ByVal Announcer As Byte)
         Try
-            ACM.SendCommand(Announcer, cssACM.eCommand.OpShowSequence)
+            ACM.SendCommand(Announcer, cssACM.eCommand.ActivateLedTest)
         Catch ex As Exception
             Try
                 MsgBox("Class frmMain: Sub ActivateLedTest" & vbNewLine & ex.Message, MsgBoxStyle.Critical, Me.Text)

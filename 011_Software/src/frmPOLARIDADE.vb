@@ -1,5 +1,4 @@
 Imports System.IO.Ports
-Imports COM_Interface.ifcCI
 Imports SolreLix
 Imports Database_Interface
 ''' <summary>
@@ -133,8 +132,8 @@ Public Class frmPOLARIDADE
             End Select
             'Inicializa a comunicação AC
             AC = New cssAC(dsMain.Tables("T006_INTERFACES").Rows(0).Item("T006_I_TIMEOUT"), dsMain.Tables("T006_INTERFACES").Rows(0).Item("T006_I_RETRY"), dsMain.Tables("T006_INTERFACES").Rows(0).Item("T006_I_DELAY"), dsMain.Tables("T006_INTERFACES").Rows(0).Item("T006_I_PROTOCOLO"))
-            'Inclui função de ocioso na fila de funções
-            AC.FunctionAdd(eFunction.Idle, ePin.RTS, eState.DontCare, 100)
+            'Inclui função de escrita na fila de funções
+            AC.FunctionAdd(eFunction.WRITE, ePin.NONE, eState.NONE, 100)
         Catch Ex As Exception
             'Mensagem de erro
             MsgBox("Class frmPOLARIDADE: Sub frmPOLARIDADE_Load" & vbCrLf & Ex.Message, vbCritical, Text)

@@ -147,7 +147,7 @@ Public Class frmRELOGIO
                                               dsMain.Tables("T006_INTERFACES").Rows(0).Item("T006_I_RETRY"), _
                                               dsMain.Tables("T006_INTERFACES").Rows(0).Item("T006_I_DELAY"), _
                                               dsMain.Tables("T006_INTERFACES").Rows(0).Item("T006_I_PROTOCOLO"))
-            Me.AC.FunctionAdd(COM_Interface.ifcCI.eFunction.RTS, COM_Interface.ifcCI.ePin.LOW, COM_Interface.ifcCI.eState.NONE, 100)
+            Me.AC.FunctionAdd(COM_Interface.ifcCI.eFunction.WRITE, COM_Interface.ifcCI.ePin.NONE, COM_Interface.ifcCI.eState.NONE, 100)
 
             ' INICIALIZAÇÃO do TIMER.
             Me.TMR = New Timers.Timer
@@ -308,9 +308,9 @@ Public Class frmRELOGIO
             Me.AC.Open(PortName, BaudRate, DataBits, Parity, StopBits)
 
             If ComboBox2.SelectedIndex = 0 Then
-                OSC = SolreLix.cssAC.eOscillator.ENABLE
+                OSC = SolreLix.cssAC.eOscillator.Enabled
             Else
-                OSC = SolreLix.cssAC.eOscillator.DISABLE
+                OSC = SolreLix.cssAC.eOscillator.Disabled
             End If
 
             If ComboBox3.SelectedIndex = 0 Then
@@ -460,7 +460,7 @@ Public Class frmRELOGIO
                 ' CTRL -> Bit D7
                 If (Buffer(9) And &H80I) = 0 Then
                     ' A clear bit 7 selects index 0. ToolStripButton2 sends index 0 as
-                    ' eOscillator.ENABLE, so reading and writing use the same mapping.
+                    ' eOscillator.Enabled, so reading and writing use the same mapping.
                     ComboBox2.SelectedIndex = 0
                 Else
                     ComboBox2.SelectedIndex = 1

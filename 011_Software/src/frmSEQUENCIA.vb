@@ -245,7 +245,7 @@ Public Class frmSEQUENCIA
                            dsMain.Tables("T006_INTERFACES").Rows(0).Item("T006_I_DELAY"), _
                            dsMain.Tables("T006_INTERFACES").Rows(0).Item("T006_I_PROTOCOLO"))
 
-            AC.FunctionAdd(COM_Interface.ifcCI.eFunction.TIMER, COM_Interface.ifcCI.ePin.NONE, COM_Interface.ifcCI.eState.NONE, 100)
+            AC.FunctionAdd(COM_Interface.ifcCI.eFunction.WRITE, COM_Interface.ifcCI.ePin.NONE, COM_Interface.ifcCI.eState.NONE, 100)
 
         Catch Ex As Exception
 
