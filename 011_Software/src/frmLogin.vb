@@ -207,9 +207,9 @@ Public Class frmLogin
         cdbiMain.OpenTable("T011_CONFIGURACOES", SqlStr, dsMain)
     End Sub
     Private Sub UpdateConfigDatabase()
-        Dim bdbConnection As System.Data.OleDb.OleDbConnection = Nothing
-        Dim bdbCommand As System.Data.OleDb.OleDbCommand = Nothing
-        Dim bdbTransaction As System.Data.OleDb.OleDbTransaction = Nothing
+        Dim bdbConnection As System.Data.Common.DbConnection = Nothing
+        Dim bdbCommand As System.Data.Common.DbCommand = Nothing
+        Dim bdbTransaction As System.Data.Common.DbTransaction = Nothing
         Dim SqlStr As String
 
         Try
@@ -245,9 +245,9 @@ Public Class frmLogin
         End Try
     End Sub
     Private Sub UpdateUserDatabase()
-        Dim bdbConnection As System.Data.OleDb.OleDbConnection = Nothing
-        Dim bdbCommand As System.Data.OleDb.OleDbCommand = Nothing
-        Dim bdbTransaction As System.Data.OleDb.OleDbTransaction = Nothing
+        Dim bdbConnection As System.Data.Common.DbConnection = Nothing
+        Dim bdbCommand As System.Data.Common.DbCommand = Nothing
+        Dim bdbTransaction As System.Data.Common.DbTransaction = Nothing
         Dim SqlStr As String
 
         Try

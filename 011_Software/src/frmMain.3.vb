@@ -1,4 +1,3 @@
-Imports System.Data.OleDb
 
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
@@ -10,9 +9,9 @@ Partial Public Class frmMain
 
     Private Sub ToolStripMenuItem6_2_1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem6_2_1.Click
 
-        Dim cnnMain As OleDbConnection = Nothing
-        Dim cmmMain As OleDbCommand = Nothing
-        Dim itsMain As OleDbTransaction = Nothing
+        Dim cnnMain As DbConnection = Nothing
+        Dim cmmMain As DbCommand = Nothing
+        Dim itsMain As DbTransaction = Nothing
 
         Try
             ' Nothing touches the database unless the user answers Yes.
