@@ -430,7 +430,7 @@ Public Class cssCI : Implements ifcCI : Implements IDisposable
 
     Public Sub Flush()
         Try
-            SerialPort.ReadExisting()   'Clear serial port read buffer
+            SerialPort.DiscardInBuffer() 'Clear serial port read buffer
             ReDim ReadBuffer(-1)        'Clear stored data on object buffer
             ReadBuffer = Nothing        'Clear stored data on object buffer
             ReadLength = 0              'Cancel any pending read operetion
