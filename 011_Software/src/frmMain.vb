@@ -40,7 +40,7 @@ Partial Public Class frmMain
     Public UserName As String = "Admin"
 
     'FUNÇÕES DE ENVIO DE MENSAGEM (PC TO LCN)
-    Private Declare Auto Function FindWindow Lib "user32" (ByVal lpClassName As String, ByVal lpWindowName As String) As IntPtr
+    Private Declare Auto Function FindWindow Lib "user32" (<MarshalAs(UnmanagedType.LPTStr)> ByVal lpClassName As String, <MarshalAs(UnmanagedType.LPTStr)> ByVal lpWindowName As String) As IntPtr
     ''' <summary>
     ''' A Declare with no access modifier is Public. Auto selects the Unicode or ANSI entry point at
     ''' run time.

@@ -22,6 +22,11 @@ Public Class cssDI
                     Adapter.Fill(DataSet, TableName)
                 End Using
             End Using
+            ' SQLite names a column of a nested join "NAME:1", where the callers look for NAME.
+            For Each Column As DataColumn In DataSet.Tables(TableName).Columns
+                Dim Suffix As Integer = Column.ColumnName.LastIndexOf(":")
+                If Suffix > 0 AndAlso Not DataSet.Tables(TableName).Columns.Contains(Column.ColumnName.Substring(0, Suffix)) Then Column.ColumnName = Column.ColumnName.Substring(0, Suffix)
+            Next
             Selects(TableName) = SQL
         Catch ex As Exception
             Throw New Exception("Class cssDI: Sub OpenTable" & vbCrLf & ex.Message)
