@@ -10,6 +10,7 @@ change that state and reads return it.
 Lines on standard input drive the alarms:
     raise P A    alarm A (1..96) of panel P goes active
     clear P A    alarm A of panel P normalises
+    off P / on P panel P stops / starts answering
     dump P       prints the panel's state as one JSON line (for tests)
 
 Usage: panel.py PATH [--protocol native|modbus] [--addresses 1,2]
@@ -58,6 +59,7 @@ class Panel:
         self.led_test = False
         self.input_test = False
         self.log = []                                   # newest first; [alarm, entry bytearray]
+        self.powered = True
 
     def now(self):
         return datetime.datetime.now() + self.clock_offset
@@ -201,7 +203,7 @@ def native_reply(panels, req):
     if xor(req[:-1]) != req[-1]:
         return None
     panel = panels.get((256 - req[1]) & 255)
-    if panel is None:
+    if panel is None or not panel.powered:
         return None
     code, data = req[2], req[3:-1]
     if code <= 0x06:
@@ -263,7 +265,7 @@ def modbus_reply(panels, req):
     if crc16(req[:-2]) != bytes(req[-2:]):
         return None
     panel = panels.get(req[0])
-    if panel is None:
+    if panel is None or not panel.powered:
         return None
     fc, start = req[1], (req[2] << 8) | req[3]
     value = (req[4] << 8) | req[5]
@@ -346,6 +348,8 @@ def main():
                         panel.raise_alarm(int(words[2]) - 1)
                     elif words[0] == 'clear':
                         panel.clear_alarm(int(words[2]) - 1)
+                    elif words[0] in ('off', 'on'):
+                        panel.powered = words[0] == 'on'
                     elif words[0] == 'dump':
                         print(json.dumps(panel.state()), flush=True)
             if master in ready:

@@ -1,0 +1,138 @@
+Imports System.IO
+Imports System.Threading
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Test helpers: a private copy of the seed database for each test, the panel stand-in on a
+''' pseudo-terminal, a wait that keeps the forms' messages flowing, and a closer for the
+''' message boxes that the forms show.
+''' </summary>
+Public Module Helpers
+
+    Public ReadOnly BinFolder As String = AppDomain.CurrentDomain.BaseDirectory
+
+    ''' <summary>Points the program's connection string at a fresh copy of the seed database.</summary>
+    Public Function FreshDatabase() As String
+        Dim Folder As String = Path.Combine(Path.GetTempPath(), "sw-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(Folder)
+        File.Copy(Path.Combine(BinFolder, "Software.db"), Path.Combine(Folder, "Software.db"))
+        AppDomain.CurrentDomain.SetData("DataDirectory", Folder & Path.DirectorySeparatorChar)
+        Return Path.Combine(Folder, "Software.db")
+    End Function
+
+    Public Function Query(ByVal Database As String, ByVal SQL As String) As DataTable
+        Dim Table As New DataTable
+        Using Connection As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & Database)
+            Using Adapter As New Mono.Data.Sqlite.SqliteDataAdapter(SQL, Connection)
+                Adapter.Fill(Table)
+            End Using
+        End Using
+        Return Table
+    End Function
+
+    Public Sub Execute(ByVal Database As String, ByVal SQL As String)
+        Using Connection As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & Database)
+            Connection.Open()
+            Using Command As New Mono.Data.Sqlite.SqliteCommand(SQL, Connection)
+                Command.ExecuteNonQuery()
+            End Using
+        End Using
+    End Sub
+
+    ''' <summary>Keeps the message loop running until Condition holds; False on time-out.</summary>
+    Public Function WaitUntil(ByVal Condition As Func(Of Boolean), Optional ByVal Seconds As Double = 10) As Boolean
+        Dim Deadline As DateTime = DateTime.Now.AddSeconds(Seconds)
+        Do
+            Application.DoEvents()
+            If Condition() Then Return True
+            Thread.Sleep(10)
+        Loop While DateTime.Now < Deadline
+        Return False
+    End Function
+
+    Public Sub Pump(ByVal Seconds As Double)
+        WaitUntil(Function() False, Seconds)
+    End Sub
+
+    Public Function FindControl(Of T As Control)(ByVal Parent As Control, ByVal Name As String) As T
+        Return CType(Parent.Controls.Find(Name, True)(0), T)
+    End Function
+
+End Module
+
+''' <summary>
+''' Closes every message box that opens while it lives, answering with Answer, and keeps their
+''' texts in Messages.
+''' </summary>
+Public Class Dialogs
+    Implements IDisposable
+
+    Public ReadOnly Messages As New List(Of String)
+    Public Answer As DialogResult = DialogResult.OK
+    Private WithEvents Ticker As New System.Windows.Forms.Timer With {.Interval = 50}
+
+    Public Sub New(Optional ByVal Answer As DialogResult = DialogResult.OK)
+        Me.Answer = Answer
+        Ticker.Start()
+    End Sub
+
+    Private Sub Ticker_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Ticker.Tick
+        For Each Form As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If Form.GetType().Name = "MessageBoxForm" Then
+                Messages.Add(String.Join(" ", Form.Controls.Cast(Of Control)().Select(Function(c) c.Text)) & " " & Form.Text)
+                Dim Text As String = Messages(Messages.Count - 1)
+                Form.DialogResult = Answer
+                Form.Close()
+            End If
+        Next
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Ticker.Stop()
+        Ticker.Dispose()
+    End Sub
+End Class
+
+''' <summary>The panel stand-in, started on a pseudo-terminal of its own.</summary>
+Public Class PanelStandIn
+    Implements IDisposable
+
+    Public ReadOnly PortName As String = "/tmp/ttyTEST" & Guid.NewGuid().ToString("N").Substring(0, 8)
+    Private ReadOnly Process As Process
+
+    Public Sub New(ByVal Protocol As String, Optional ByVal Addresses As String = "1,2")
+        Dim Info As New ProcessStartInfo("python3", String.Format("""{0}"" {1} --protocol {2} --addresses {3}", Path.Combine(BinFolder, "..", "stubs", "panel.py"), PortName, Protocol, Addresses))
+        Info.UseShellExecute = False
+        Info.RedirectStandardInput = True
+        Info.RedirectStandardOutput = True
+        Info.EnvironmentVariables.Remove("LD_PRELOAD")
+        Process = Process.Start(Info)
+        If Process.StandardOutput.ReadLine() Is Nothing Then Throw New Exception("The panel stand-in did not start.")
+    End Sub
+
+    Public Sub Send(ByVal Line As String)
+        Process.StandardInput.WriteLine(Line)
+        Process.StandardInput.Flush()
+        Thread.Sleep(50)
+    End Sub
+
+    ''' <summary>The state of one panel, as the stand-in prints it.</summary>
+    Public Function State(ByVal Address As Integer) As String
+        Process.StandardInput.WriteLine("dump " & Address.ToString())
+        Process.StandardInput.Flush()
+        Return Process.StandardOutput.ReadLine()
+    End Function
+
+    Public Sub [Stop]()
+        If Not Process.HasExited Then
+            Process.StandardInput.Close()
+            Process.Kill()
+            Process.WaitForExit()
+        End If
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        [Stop]()
+    End Sub
+End Class
