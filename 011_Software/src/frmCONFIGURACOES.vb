@@ -145,9 +145,12 @@ Public Class frmCONFIGURACOES
         End Try
     End Sub
 
-    Private Sub OnSaveEvent(ByRef AllowSave As Boolean) Handles Me.OnSave
-        ' Listeners get the company as it is held in the current row at this moment.
+    Private Sub OnSavedEvent() Handles Me.OnSaved
+        ' Raised once the row is saved, so listeners that reread it get the new company.
         RaiseEvent OnCompanyChange(bsMaster.Current("T011_S_COMPANY"))
+    End Sub
+
+    Private Sub OnSaveEvent(ByRef AllowSave As Boolean) Handles Me.OnSave
         ' Copying the box states into the row here is the only way the switches reach the saved
         ' record.
         bsMaster.Current("T011_S_AUTO_START") = CheckBox1.Checked

@@ -104,9 +104,9 @@ Partial Public Class frmMain
             Supervisory.CreateAlarmsView(Panel2)
             'Update Grid
             If ToolStripComboBox1.SelectedIndex >= 0 Then
-                ' SelectedIndex is zero-based while the views are numbered from 1. Index 2
-                ' therefore shows view 3, and no selection (-1) falls back to view 1.
-                Supervisory.UpdateAlarmsView(ToolStripComboBox1.SelectedIndex + 1, Panel2)
+                ' The combo lists the supervised announcers in the order of T007_ANUNCIADORES, so
+                ' its position gives the announcer's address; no selection (-1) falls back to view 1.
+                Supervisory.UpdateAlarmsView(dsMain.Tables("T007_ANUNCIADORES").Rows(ToolStripComboBox1.SelectedIndex)("T007_I_CODIGO"), Panel2)
             Else : Supervisory.UpdateAlarmsView(1, Panel2)
             End If
         Catch ex As Exception
@@ -129,7 +129,7 @@ Partial Public Class frmMain
             If ToolStripComboBox1.SelectedIndex >= 0 Then
                 ' This uses the same numbering as the alarms view: SelectedIndex + 1, or 1 when
                 ' nothing is selected.
-                Supervisory.UpdateAlarmsESView(ToolStripComboBox1.SelectedIndex + 1, Panel3)
+                Supervisory.UpdateAlarmsESView(dsMain.Tables("T007_ANUNCIADORES").Rows(ToolStripComboBox1.SelectedIndex)("T007_I_CODIGO"), Panel3)
             Else : Supervisory.UpdateAlarmsESView(1, Panel3)
             End If
         Catch ex As Exception

@@ -364,17 +364,17 @@ Partial Public Class frmMain
     Private Sub UpdateDisplay()
         Try
             Supervisory.UpdateAnnouncersView(Panel1)
-            ' With nothing selected, announcer 1 is shown. Otherwise the list position plus one is
-            ' the announcer number.
+            ' With nothing selected, announcer 1 is shown. Otherwise the selected announcer's address
+            ' is shown.
             If ToolStripComboBox1.SelectedIndex < 0 Then
                 Supervisory.UpdateAlarmsView(1, Panel2)
             Else
-                Supervisory.UpdateAlarmsView(ToolStripComboBox1.SelectedIndex + 1, Panel2)
+                Supervisory.UpdateAlarmsView(dsMain.Tables("T007_ANUNCIADORES").Rows(ToolStripComboBox1.SelectedIndex)("T007_I_CODIGO"), Panel2)
             End If
             If ToolStripComboBox1.SelectedIndex < 0 Then
                 Supervisory.UpdateAlarmsESView(1, Panel3)
             Else
-                Supervisory.UpdateAlarmsESView(ToolStripComboBox1.SelectedIndex + 1, Panel3)
+                Supervisory.UpdateAlarmsESView(dsMain.Tables("T007_ANUNCIADORES").Rows(ToolStripComboBox1.SelectedIndex)("T007_I_CODIGO"), Panel3)
             End If
         Catch ex As Exception
             Try

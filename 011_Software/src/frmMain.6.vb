@@ -48,10 +48,10 @@ Partial Public Class frmMain
             Me.ToolStripMenuItem4_4.Visible = .Rows.Find("frmCONFIGURACOES")("VISUALIZAR")
 
             Me.ToolStripMenuItem5.Visible = CBool(.Rows.Find("frmPOLARIDADE")("VISUALIZAR")) Or CBool(.Rows.Find("frmEXISTENCIA")("VISUALIZAR")) Or CBool(.Rows.Find("frmSEQUENCIA")("VISUALIZAR")) Or CBool(.Rows.Find("frmRELOGIO")("VISUALIZAR"))
-            Me.ToolStripMenuItem5_1.Visible = .Rows.Find("frmPOLARIDADE")("VISUALIZAR")
+            Me.ToolStripMenuItem5_1.Visible = .Rows.Find("frmRELOGIO")("VISUALIZAR")
             Me.ToolStripMenuItem5_2.Visible = .Rows.Find("frmEXISTENCIA")("VISUALIZAR")
-            Me.ToolStripMenuItem5_3.Visible = .Rows.Find("frmSEQUENCIA")("VISUALIZAR")
-            Me.ToolStripMenuItem5_4.Visible = .Rows.Find("frmRELOGIO")("VISUALIZAR")
+            Me.ToolStripMenuItem5_3.Visible = .Rows.Find("frmPOLARIDADE")("VISUALIZAR")
+            Me.ToolStripMenuItem5_4.Visible = .Rows.Find("frmSEQUENCIA")("VISUALIZAR")
 
             Me.ToolStripMenuItem6.Visible = CBool(.Rows.Find("frmANC")("VISUALIZAR")) Or CBool(.Rows.Find("frmAMC")("VISUALIZAR")) Or CBool(.Rows.Find("fncClearEvents")("VISUALIZAR"))
             Me.ToolStripMenuItem6_1.Visible = CBool(.Rows.Find("frmANC")("VISUALIZAR")) Or CBool(.Rows.Find("frmAMC")("VISUALIZAR"))
@@ -196,18 +196,21 @@ Partial Public Class frmMain
         If Message.Msg = &H2710 And Running Then
             SendMessage("Placar Eletrônico - Execução", &H2710, CByte(0), CByte(1))
             For Announcer As Byte = 1 To ACM.AnnouncersCount
+                ' ACM counts announcers by position, in the order of T007_ANUNCIADORES; the display
+                ' is told their addresses.
+                Dim Address As Byte = dsMain.Tables("T007_ANUNCIADORES").Rows(Announcer - 1)("T007_I_CODIGO")
                 If ACM.AnnouncerOffline(Announcer) Then
                     ' Offline announcers are reported with 0 and online ones with 1. Index 0 is
                     ' always sent first with 1.
-                    SendMessage("Placar Eletrônico - Execução", &H2710, Announcer, CByte(0))
+                    SendMessage("Placar Eletrônico - Execução", &H2710, Address, CByte(0))
                 Else
-                    SendMessage("Placar Eletrônico - Execução", &H2710, Announcer, CByte(1))
+                    SendMessage("Placar Eletrônico - Execução", &H2710, Address, CByte(1))
                 End If
                 For Alarm As Byte = 1 To ACM.AlarmsCount(Announcer)
                     Dim LEDState As Byte = ACM.AlarmLogicalState(Announcer, Alarm)
                     ' Alarms with logical state 0 are not sent. For each announcer the display
                     ' receives its online flag and then only its nonzero alarm states.
-                    If LEDState <> 0 Then SendMessage("Placar Eletrônico - Execução", &H2710, Announcer, Alarm, LEDState)
+                    If LEDState <> 0 Then SendMessage("Placar Eletrônico - Execução", &H2710, Address, Alarm, LEDState)
                 Next
             Next
         End If

@@ -545,11 +545,8 @@ Public Class frmRELOGIO
                 h += 1
             End If
 
-            If h = 24 Then
-                h = 0
-            End If
-
-            DateTimePicker1.Value = New Date(Y, M, D, h, mn, s)
+            ' Hour 24 carries into the next day.
+            DateTimePicker1.Value = New Date(Y, M, D, 0, mn, s).AddHours(h)
 
         Catch Excp As Exception
             MsgBox("Class frmRELOGIO: Sub Timer" & vbNewLine & Excp.Message, MsgBoxStyle.Critical, Me.Text)
