@@ -18,6 +18,10 @@ Public Module Helpers
         Directory.CreateDirectory(Folder)
         File.Copy(Path.Combine(BinFolder, "Software.db"), Path.Combine(Folder, "Software.db"))
         AppDomain.CurrentDomain.SetData("DataDirectory", Folder & Path.DirectorySeparatorChar)
+        ' The runner's process reads no settings of the program's own config file, so the
+        ' program's connection string is given here as Software.exe.config gives it.
+        Dim Settings As Configuration.ApplicationSettingsBase = GetType(Software.frmLogin).Assembly.GetType("Software.sttMain").GetProperty("Default").GetValue(Nothing)
+        Settings("Default_ConnectionString") = "Data Source=|DataDirectory|Software.db"
         Return Path.Combine(Folder, "Software.db")
     End Function
 
@@ -59,6 +63,38 @@ Public Module Helpers
         Return CType(Parent.Controls.Find(Name, True)(0), T)
     End Function
 
+    ''' <summary>A field of a form (its controls and menu items are Friend to the program).</summary>
+    Public Function Field(Of T)(ByVal Owner As Object, ByVal Name As String) As T
+        Dim Type As Type = Owner.GetType()
+        Dim Info As Reflection.FieldInfo = Nothing
+        Dim Flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public
+        ' A WithEvents field is a property over a hidden field.
+        Dim Prop As Reflection.PropertyInfo = Type.GetProperty(Name, Flags)
+        If Prop IsNot Nothing Then Return CType(Prop.GetValue(Owner), T)
+        While Info Is Nothing
+            Info = Type.GetField(Name, Flags)
+            Type = Type.BaseType
+        End While
+        Return CType(Info.GetValue(Owner), T)
+    End Function
+
+    ''' <summary>Types one key into a control, as the keyboard would raise it.</summary>
+    Public Sub Press(ByVal Target As Control, ByVal Key As Char)
+        GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Target, New Object() {New KeyPressEventArgs(Key)})
+    End Sub
+
+    ''' <summary>The open form with the given name, or Nothing.</summary>
+    Public Function OpenForm(ByVal Name As String) As Form
+        Return Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Name = Name AndAlso Not f.IsDisposed)
+    End Function
+
+    Public Sub CloseAll()
+        For Each Form As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            Form.Dispose()
+        Next
+        Application.DoEvents()
+    End Sub
+
 End Module
 
 ''' <summary>
@@ -80,8 +116,8 @@ Public Class Dialogs
     Private Sub Ticker_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Ticker.Tick
         For Each Form As Form In Application.OpenForms.Cast(Of Form)().ToList()
             If Form.GetType().Name = "MessageBoxForm" Then
-                Messages.Add(String.Join(" ", Form.Controls.Cast(Of Control)().Select(Function(c) c.Text)) & " " & Form.Text)
-                Dim Text As String = Messages(Messages.Count - 1)
+                ' Mono's message box draws its text from a private string field.
+                Messages.Add(String.Join(" ", Form.GetType().GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Where(Function(f) f.FieldType Is GetType(String)).Select(Function(f) CStr(f.GetValue(Form)))) & " " & Form.Text)
                 Form.DialogResult = Answer
                 Form.Close()
             End If

@@ -164,6 +164,7 @@ namespace Control_Engine
                     System.Windows.Forms.Binding BindTextBox = new System.Windows.Forms.Binding("Text", Binding, Member);
                     BindTextBox.Format += OnTextBoxBindingFormat;
                     BindTextBox.Parse += OnTextBoxBindingParse;
+                    BindTextBox.DataSourceUpdateMode = System.Windows.Forms.DataSourceUpdateMode.OnPropertyChanged;
                     // Existing bindings are cleared first. A second binding on Text would throw,
                     // and calling this method again rebinds the box instead of failing.
                     Control.DataBindings.Clear();

@@ -148,7 +148,7 @@ Public Class frmMaster
             RaiseEvent OnAdd(AllowAdd)
             ' AddNew runs before the engine switches to add mode so the new row exists first; on
             ' failure the engine goes back to View.
-            If AllowAdd = True Then bsMaster.AddNew()
+            If AllowAdd = True Then bsMaster.Position = bsMaster.IndexOf(bsMaster.AddNew())
             If AllowAdd = True Then Me.cceMaster.EnablingEngine.Add(Me, bsMaster)
             If AllowAdd = True Then RaiseEvent OnAdded()
         Catch ex As Exception

@@ -207,7 +207,7 @@ Public Class frmMasterDetail
 
             ' AddNew comes first, so the enabling engine switches to add state with the new
             ' row already current.
-            If AllowAdd Then bsDetail.AddNew()
+            If AllowAdd Then bsDetail.Position = bsDetail.IndexOf(bsDetail.AddNew())
             If AllowAdd Then cceMasterDetail.EnablingEngine.Add(Me, bsDetail)
             If AllowAdd Then RaiseEvent OnAdded()
         Catch ex As Exception
