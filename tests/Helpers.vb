@@ -16,7 +16,9 @@ Public Module Helpers
     Public Function FreshDatabase() As String
         Dim Folder As String = Path.Combine(Path.GetTempPath(), "sw-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(Folder)
-        File.Copy(Path.Combine(BinFolder, "Software.db"), Path.Combine(Folder, "Software.db"))
+        ' Made from the seed data, as the build makes bin/Software.db.
+        Dim Maker As Process = Process.Start(New ProcessStartInfo("sh", String.Format("-c ""sqlite3 '{0}' < '{1}'""", Path.Combine(Folder, "Software.db"), Path.Combine(BinFolder, "..", "011_Software", "src", "Software.sql"))) With {.UseShellExecute = False})
+        Maker.WaitForExit()
         AppDomain.CurrentDomain.SetData("DataDirectory", Folder & Path.DirectorySeparatorChar)
         ' The runner's process reads no settings of the program's own config file, so the
         ' program's connection string is given here as Software.exe.config gives it.
@@ -113,8 +115,22 @@ Public Class Dialogs
         Ticker.Start()
     End Sub
 
+    ''' <summary>What to do with a dialog of the given form name once it shows; it is closed after.</summary>
+    Public ReadOnly Handlers As New Dictionary(Of String, Action(Of Form))
+    Private ReadOnly Handled As New HashSet(Of Form)
+
     Private Sub Ticker_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Ticker.Tick
         For Each Form As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If Handlers.ContainsKey(Form.Name) AndAlso Form.Visible AndAlso Handled.Add(Form) Then
+                Ticker.Stop()
+                Try
+                    Handlers(Form.Name)(Form)
+                Finally
+                    Form.Close()
+                    Ticker.Start()
+                End Try
+                Continue For
+            End If
             If Form.GetType().Name = "MessageBoxForm" Then
                 ' Mono's message box draws its text from a private string field.
                 Messages.Add(String.Join(" ", Form.GetType().GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Where(Function(f) f.FieldType Is GetType(String)).Select(Function(f) CStr(f.GetValue(Form)))) & " " & Form.Text)
