@@ -57,6 +57,27 @@ Public Module Helpers
         Return False
     End Function
 
+    ''' <summary>
+    ''' Runs a test's forms on a thread of their own: the program ends with Application.Exit, which
+    ''' leaves a quit message behind on the thread that called it.
+    ''' </summary>
+    Public Sub UI(ByVal Body As Action)
+        Dim Failure As Exception = Nothing
+        Dim Worker As New Thread(Sub()
+                                     Try
+                                         Body()
+                                     Catch ex As Exception
+                                         Failure = ex
+                                     Finally
+                                         CloseAll()
+                                     End Try
+                                 End Sub)
+        Worker.SetApartmentState(ApartmentState.STA)
+        Worker.Start()
+        Worker.Join()
+        If Failure IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(Failure).Throw()
+    End Sub
+
     Public Sub Pump(ByVal Seconds As Double)
         WaitUntil(Function() False, Seconds)
     End Sub

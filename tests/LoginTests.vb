@@ -2,12 +2,12 @@ Imports Software
 
 ''' <summary>frmLogin and the start of frmMain, on a copy of the seed database.</summary>
 Public Class LoginTests
-    Implements IDisposable
 
     Private ReadOnly Database As String = FreshDatabase()
-    Private ReadOnly Login As New frmLogin
+    Private Login As frmLogin
 
-    Public Sub New()
+    Private Sub ShowLogin()
+        Login = New frmLogin
         Using D As New Dialogs
             Login.Show()
             Pump(1)
@@ -21,61 +21,70 @@ Public Class LoginTests
 
     <Fact>
     Public Sub AdministratorLogsInAndAWrongPasswordStays()
-        Assert.Equal("Admin", Box("TextBox1").Text)
-        Box("TextBox2").Text = "wrong"
-        Using D As New Dialogs
-            FindControl(Of Button)(Login, "Button1").PerformClick()
-            Assert.True(WaitUntil(Function() D.Messages.Count > 0))
-            Assert.Contains("Usuário ou senha inválidos.", D.Messages(0))
-        End Using
-        Assert.Null(OpenForm("frmMain"))
+        UI(Sub()
+            ShowLogin()
+            Assert.Equal("Admin", Box("TextBox1").Text)
+            Box("TextBox2").Text = "wrong"
+            Using D As New Dialogs
+                FindControl(Of Button)(Login, "Button1").PerformClick()
+                Assert.True(WaitUntil(Function() D.Messages.Count > 0))
+                Assert.Contains("Usuário ou senha inválidos.", D.Messages(0))
+            End Using
+            Assert.Null(OpenForm("frmMain"))
 
-        Box("TextBox2").Text = "admin"
-        Press(Box("TextBox2"), ChrW(13))
-        Assert.True(WaitUntil(Function() OpenForm("frmMain") IsNot Nothing AndAlso OpenForm("frmMain").Visible))
-        Assert.Equal("Supervisão de anunciadores", OpenForm("frmMain").Text)
-        Assert.False(Login.Visible)
+            Box("TextBox2").Text = "admin"
+            Press(Box("TextBox2"), ChrW(13))
+            Assert.True(WaitUntil(Function() OpenForm("frmMain") IsNot Nothing AndAlso OpenForm("frmMain").Visible))
+            Assert.Equal("Supervisão de anunciadores", OpenForm("frmMain").Text)
+            Assert.False(Login.Visible)
+           End Sub)
     End Sub
 
     <Fact>
     Public Sub EscapeClosesTheLogin()
-        Press(Box("TextBox1"), ChrW(27))
-        Assert.True(WaitUntil(Function() Login.IsDisposed))
+        UI(Sub()
+            ShowLogin()
+            Press(Box("TextBox1"), ChrW(27))
+            Assert.True(WaitUntil(Function() Login.IsDisposed))
+           End Sub)
     End Sub
 
     <Fact>
     Public Sub ChangesThePasswordOnlyWhenTheConfirmationMatches()
-        FindControl(Of TabControl)(Login, "TabControl1").SelectedIndex = 1
-        Box("TextBox4").Text = "admin"
-        Box("TextBox5").Text = "new1"
-        Box("TextBox6").Text = "new2"
-        Using D As New Dialogs
-            FindControl(Of Button)(Login, "Button3").PerformClick()
-            Assert.True(WaitUntil(Function() D.Messages.Count > 0))
-            Assert.Contains("diferentes", D.Messages(0))
-            Box("TextBox6").Text = "new1"
-            FindControl(Of Button)(Login, "Button3").PerformClick()
-            Assert.True(WaitUntil(Function() D.Messages.Count > 1))
-            Assert.Contains("Senha alterada", D.Messages(1))
-        End Using
-        Assert.Equal("new1", Query(Database, "SELECT T005_S_SENHA FROM T005_USUARIOS WHERE T005_S_LOGIN = 'Admin'").Rows(0)(0))
+        UI(Sub()
+            ShowLogin()
+            FindControl(Of TabControl)(Login, "TabControl1").SelectedIndex = 1
+            Box("TextBox4").Text = "admin"
+            Box("TextBox5").Text = "new1"
+            Box("TextBox6").Text = "new2"
+            Using D As New Dialogs
+                FindControl(Of Button)(Login, "Button3").PerformClick()
+                Assert.True(WaitUntil(Function() D.Messages.Count > 0))
+                Assert.Contains("diferentes", D.Messages(0))
+                Box("TextBox6").Text = "new1"
+                FindControl(Of Button)(Login, "Button3").PerformClick()
+                Assert.True(WaitUntil(Function() D.Messages.Count > 1))
+                Assert.Contains("Senha alterada", D.Messages(1))
+            End Using
+            Assert.Equal("new1", Query(Database, "SELECT T005_S_SENHA FROM T005_USUARIOS WHERE T005_S_LOGIN = 'Admin'").Rows(0)(0))
+           End Sub)
     End Sub
 
     <Fact>
     Public Sub SwitchingTheLanguageRelabelsAndIsRemembered()
-        FindControl(Of ComboBox)(Login, "ComboBox1").SelectedIndex = 2
-        Assert.Equal("System login", Login.Text)
-        Assert.Equal("Log in", FindControl(Of Button)(Login, "Button1").Text)
-        Box("TextBox2").Text = "admin"
-        FindControl(Of Button)(Login, "Button1").PerformClick()
-        Assert.True(WaitUntil(Function() OpenForm("frmMain") IsNot Nothing AndAlso OpenForm("frmMain").Visible))
-        Assert.Equal("Annunciator supervision", OpenForm("frmMain").Text)
-        Dim Config As DataRow = Query(Database, "SELECT * FROM T011_CONFIGURACOES").Rows(0)
-        Assert.Equal("Admin", Config("T011_S_LOGON"))
-        Assert.Equal("2", Config("T011_S_LANGUAGE").ToString())
+        UI(Sub()
+            ShowLogin()
+            FindControl(Of ComboBox)(Login, "ComboBox1").SelectedIndex = 2
+            Assert.Equal("System login", Login.Text)
+            Assert.Equal("Log in", FindControl(Of Button)(Login, "Button1").Text)
+            Box("TextBox2").Text = "admin"
+            FindControl(Of Button)(Login, "Button1").PerformClick()
+            Assert.True(WaitUntil(Function() OpenForm("frmMain") IsNot Nothing AndAlso OpenForm("frmMain").Visible))
+            Assert.Equal("Annunciator supervision", OpenForm("frmMain").Text)
+            Dim Config As DataRow = Query(Database, "SELECT * FROM T011_CONFIGURACOES").Rows(0)
+            Assert.Equal("Admin", Config("T011_S_LOGON"))
+            Assert.Equal("2", Config("T011_S_LANGUAGE").ToString())
+           End Sub)
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
-        CloseAll()
-    End Sub
 End Class

@@ -2,7 +2,6 @@ Imports Software
 
 ''' <summary>frmMain's menus, status bar, exit, about box and history purge.</summary>
 Public Class MainTests
-    Implements IDisposable
 
     Private ReadOnly Database As String = FreshDatabase()
 
@@ -19,56 +18,61 @@ Public Class MainTests
 
     <Fact>
     Public Sub MenusFollowTheUsersPrivileges()
-        Execute(Database, "UPDATE T004_PRIVILEGIOS_DE_ACESSO SET T004_B_VISUALIZAR = 0 WHERE T001_I_CODIGO IN (SELECT T001_I_CODIGO FROM T001_FORMULARIOS WHERE T001_S_NOME IN ('frmRELOGIO', 'frmAMC'))")
-        Dim Main As frmMain = Open()
-        Assert.False(Item(Main, "5_1").Available)
-        Assert.True(Item(Main, "5_3").Available And Item(Main, "5_4").Available And Item(Main, "5_2").Available)
-        Assert.False(Item(Main, "6_1_2").Available)
-        Assert.True(Item(Main, "6_1_1").Available)
-        Assert.Equal("Relógio", Item(Main, "5_1").Text)
+        UI(Sub()
+            Execute(Database, "UPDATE T004_PRIVILEGIOS_DE_ACESSO SET T004_B_VISUALIZAR = 0 WHERE T001_I_CODIGO IN (SELECT T001_I_CODIGO FROM T001_FORMULARIOS WHERE T001_S_NOME IN ('frmRELOGIO', 'frmAMC'))")
+            Dim Main As frmMain = Open()
+            Assert.False(Item(Main, "5_1").Available)
+            Assert.True(Item(Main, "5_3").Available And Item(Main, "5_4").Available And Item(Main, "5_2").Available)
+            Assert.False(Item(Main, "6_1_2").Available)
+            Assert.True(Item(Main, "6_1_1").Available)
+            Assert.Equal("Relógio", Item(Main, "5_1").Text)
+           End Sub)
     End Sub
 
     <Fact>
     Public Sub StatusBarToggleAndExit()
-        Dim Main As frmMain = Open()
-        Dim Status As StatusStrip = Field(Of StatusStrip)(Main, "StatusStrip")
-        Assert.Equal("Empresa", Status.Items(0).Text)
-        Item(Main, "2_1").PerformClick()
-        Assert.False(Status.Visible)
-        Item(Main, "2_1").PerformClick()
-        Assert.True(Status.Visible)
-        Item(Main, "1_1").PerformClick()
-        Assert.True(WaitUntil(Function() Main.IsDisposed))
+        UI(Sub()
+            Dim Main As frmMain = Open()
+            Dim Status As StatusStrip = Field(Of StatusStrip)(Main, "StatusStrip")
+            Assert.Equal("Empresa", Status.Items(0).Text)
+            Item(Main, "2_1").PerformClick()
+            Assert.False(Status.Visible)
+            Item(Main, "2_1").PerformClick()
+            Assert.True(Status.Visible)
+            Item(Main, "1_1").PerformClick()
+            Assert.True(WaitUntil(Function() Main.IsDisposed))
+           End Sub)
     End Sub
 
     <Fact>
     Public Sub AboutShowsTheVersion()
-        Dim Main As frmMain = Open()
-        Dim Seen As String = Nothing
-        Using D As New Dialogs
-            D.Handlers("frmSOBRE") = Sub(About) Seen = About.Text & "|" & FindControl(Of Label)(About, "Label3").Text
-            Item(Main, "7").PerformClick()
-        End Using
-        Assert.Equal("Sobre|Versão " & GetType(frmMain).Assembly.GetName().Version.ToString(), Seen)
+        UI(Sub()
+            Dim Main As frmMain = Open()
+            Dim Seen As String = Nothing
+            Using D As New Dialogs
+                D.Handlers("frmSOBRE") = Sub(About) Seen = About.Text & "|" & FindControl(Of Label)(About, "Label3").Text
+                Item(Main, "7").PerformClick()
+            End Using
+            Assert.Equal("Sobre|Versão " & GetType(frmMain).Assembly.GetName().Version.ToString(), Seen)
+           End Sub)
     End Sub
 
     <Fact>
     Public Sub ClearingTheHistoryAsksFirst()
-        Execute(Database, "INSERT INTO T010_HISTORICO VALUES (1, 1, 1, 2, '2026-01-02 03:04:05', '2026-01-02 03:05:00', NULL, NULL, 0)")
-        Dim Main As frmMain = Open()
-        Using D As New Dialogs(DialogResult.No)
-            Item(Main, "6_2_1").PerformClick()
-            Assert.Contains("Deseja apagar", D.Messages(0))
-        End Using
-        Assert.Equal(1, Query(Database, "SELECT * FROM T010_HISTORICO").Rows.Count)
-        Using D As New Dialogs(DialogResult.Yes)
-            Item(Main, "6_2_1").PerformClick()
-            Assert.Contains("Histórico apagado.", D.Messages(1))
-        End Using
-        Assert.Equal(0, Query(Database, "SELECT * FROM T010_HISTORICO").Rows.Count)
+        UI(Sub()
+            Execute(Database, "INSERT INTO T010_HISTORICO VALUES (1, 1, 1, 2, '2026-01-02 03:04:05', '2026-01-02 03:05:00', NULL, NULL, 0)")
+            Dim Main As frmMain = Open()
+            Using D As New Dialogs(DialogResult.No)
+                Item(Main, "6_2_1").PerformClick()
+                Assert.Contains("Deseja apagar", D.Messages(0))
+            End Using
+            Assert.Equal(1, Query(Database, "SELECT * FROM T010_HISTORICO").Rows.Count)
+            Using D As New Dialogs(DialogResult.Yes)
+                Item(Main, "6_2_1").PerformClick()
+                Assert.Contains("Histórico apagado.", D.Messages(1))
+            End Using
+            Assert.Equal(0, Query(Database, "SELECT * FROM T010_HISTORICO").Rows.Count)
+           End Sub)
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
-        CloseAll()
-    End Sub
 End Class

@@ -178,6 +178,8 @@ Public Class frmLogin
     Private Function AlreadyRunning() As Boolean
         Dim CrtProc As Process = Process.GetCurrentProcess
         Dim AllProc() As Process = Process.GetProcessesByName(CrtProc.ProcessName)
+        ' Under Mono the other instances carry the runtime's name, and their command line names the program.
+        If IO.Path.GetFileName(CrtProc.MainModule.FileName).StartsWith("mono") Then AllProc = Process.GetProcessesByName(IO.Path.GetFileName(CrtProc.MainModule.FileName)).Where(Function(p) IO.File.ReadAllText("/proc/" & p.Id & "/cmdline").Contains(CrtProc.ProcessName & ".exe")).Concat({CrtProc}).ToArray()
         If AllProc.Length = 1 Then Return False
         For i As Integer = 0 To AllProc.Length - 1
             If AllProc(i).MainModule.FileName = CrtProc.MainModule.FileName And AllProc(i).StartTime < CrtProc.StartTime Then
