@@ -129,29 +129,24 @@ Public Class Dialogs
 
     Public ReadOnly Messages As New List(Of String)
     Public Answer As DialogResult = DialogResult.OK
-    Private WithEvents Ticker As New System.Windows.Forms.Timer With {.Interval = 50}
-
-    Public Sub New(Optional ByVal Answer As DialogResult = DialogResult.OK)
-        Me.Answer = Answer
-        Ticker.Start()
-    End Sub
-
     ''' <summary>What to do with a dialog of the given form name once it shows; it is closed after.</summary>
     Public ReadOnly Handlers As New Dictionary(Of String, Action(Of Form))
     Private ReadOnly Handled As New HashSet(Of Form)
+    ''' <summary>The first failure inside a handler, thrown again when the closer is disposed.</summary>
+    Private Failure As Exception
+    ' Two timers: a tick does not fire again while it runs, and the message boxes that a
+    ' handler brings up must still be closed.
+    Private WithEvents BoxTicker As New System.Windows.Forms.Timer With {.Interval = 50}
+    Private WithEvents FormTicker As New System.Windows.Forms.Timer With {.Interval = 50}
 
-    Private Sub Ticker_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Ticker.Tick
+    Public Sub New(Optional ByVal Answer As DialogResult = DialogResult.OK)
+        Me.Answer = Answer
+        BoxTicker.Start()
+        FormTicker.Start()
+    End Sub
+
+    Private Sub BoxTicker_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles BoxTicker.Tick
         For Each Form As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            If Handlers.ContainsKey(Form.Name) AndAlso Form.Visible AndAlso Handled.Add(Form) Then
-                Ticker.Stop()
-                Try
-                    Handlers(Form.Name)(Form)
-                Finally
-                    Form.Close()
-                    Ticker.Start()
-                End Try
-                Continue For
-            End If
             If Form.GetType().Name = "MessageBoxForm" Then
                 ' Mono's message box draws its text from a private string field.
                 Messages.Add(String.Join(" ", Form.GetType().GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Where(Function(f) f.FieldType Is GetType(String)).Select(Function(f) CStr(f.GetValue(Form)))) & " " & Form.Text)
@@ -161,9 +156,24 @@ Public Class Dialogs
         Next
     End Sub
 
+    Private Sub FormTicker_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles FormTicker.Tick
+        For Each Form As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If Handlers.ContainsKey(Form.Name) AndAlso Form.Visible AndAlso Handled.Add(Form) Then
+                Try
+                    Handlers(Form.Name)(Form)
+                Catch ex As Exception
+                    If Failure Is Nothing Then Failure = ex
+                Finally
+                    Form.Close()
+                End Try
+            End If
+        Next
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
-        Ticker.Stop()
-        Ticker.Dispose()
+        BoxTicker.Dispose()
+        FormTicker.Dispose()
+        If Failure IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(Failure).Throw()
     End Sub
 End Class
 

@@ -117,6 +117,7 @@ Public Class frmANUNCIADORES
         bsMaster.Current("T006_I_CODIGO") = 1
         bsMaster.Current("T007_I_CODIGO") = Address
         bsMaster.Current("T007_B_SUPERVISIONAR") = True
+        bsMaster.ResetBindings(False)
     End Sub
 
     Private Sub OnSaveEvent(ByRef AllowSave As Boolean) Handles Me.OnSave

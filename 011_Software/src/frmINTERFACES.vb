@@ -163,6 +163,7 @@ Public Class frmINTERFACES
         bsMaster.Current("T006_I_DELAY") = 10
         bsMaster.Current("T006_I_WAKE") = 5
         bsMaster.Current("T006_I_PROTOCOLO") = 0
+        bsMaster.ResetBindings(False)
         ShowCodes()
     End Sub
 

@@ -76,6 +76,8 @@ namespace Enabling_Engine
     {
       try
       {
+        // The record is put in edit, so that what the bound fields write can be cancelled.
+        if (Binding != null && Binding.Current is System.ComponentModel.IEditableObject) ((System.ComponentModel.IEditableObject)Binding.Current).BeginEdit();
         SetState(true, Binding);
       }
       catch (Exception ex)
