@@ -27,6 +27,13 @@ Public Module Helpers
         Return Path.Combine(Folder, "Software.db")
     End Function
 
+    ''' <summary>The messages that the display stand-in logs from now on (tests/run names its log).</summary>
+    Public Function DisplayMessages() As Func(Of String)
+        Dim Log As String = Environment.GetEnvironmentVariable("USER32_DISPLAY_LOG")
+        Dim Start As Long = If(File.Exists(Log), New FileInfo(Log).Length, 0)
+        Return Function() If(File.Exists(Log), File.ReadAllText(Log).Substring(CInt(Start)), "")
+    End Function
+
     Public Function Query(ByVal Database As String, ByVal SQL As String) As DataTable
         Dim Table As New DataTable
         Using Connection As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & Database)
@@ -112,10 +119,14 @@ Public Module Helpers
     End Function
 
     Public Sub CloseAll()
-        For Each Form As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            Form.Dispose()
-        Next
-        Application.DoEvents()
+        ' Updates that the link threads queued may still arrive and show a message.
+        Using D As New Dialogs
+            Pump(0.3)
+            For Each Form As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                Form.Dispose()
+            Next
+            Pump(0.3)
+        End Using
     End Sub
 
 End Module

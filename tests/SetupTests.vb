@@ -26,8 +26,7 @@ Public Class SetupTests
     Public Sub InterfaceChangesAreUsedByTheNextStart()
         UI(Sub()
                Using Panel As New PanelStandIn("modbus")
-                   Dim Display As String = Path.GetTempFileName()
-                   Environment.SetEnvironmentVariable("USER32_DISPLAY_LOG", Display)
+                   Dim Display As Func(Of String) = DisplayMessages()
                    Dim Main As frmMain = OpenMain()
                    Using D As New Dialogs
                        D.Handlers("frmINTERFACES") = Sub(F)
@@ -48,10 +47,9 @@ Public Class SetupTests
                    Item(Main, "3_1").PerformClick()
                    Try
                        ' Announcer 1 online, reported to the display as (1 << 16) | 1.
-                       Assert.True(WaitUntil(Function() File.ReadAllText(Display).Contains(" 65537 ")))
+                       Assert.True(WaitUntil(Function() Display().Contains(" 65537 ")))
                    Finally
                        Item(Main, "3_2").PerformClick()
-                       Environment.SetEnvironmentVariable("USER32_DISPLAY_LOG", Nothing)
                    End Try
                End Using
            End Sub)
