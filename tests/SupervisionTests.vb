@@ -1,0 +1,66 @@
+Imports Software
+
+''' <summary>Supervision > Start against the panel stand-in: views, commands, history, display.</summary>
+Public Class SupervisionTests
+
+    Private ReadOnly Database As String = FreshDatabase()
+
+    Private Shared ReadOnly Online As Color = Color.FromArgb(255, 128, 255, 128)
+    Private Shared ReadOnly Alarmed As Color = Color.FromArgb(255, 255, 128, 128)
+
+    Private Function Tiles(ByVal Main As frmMain) As List(Of Control)
+        Return Field(Of Panel)(Main, "Panel1").Controls.Cast(Of Control)().Where(Function(c) c.Visible).ToList()
+    End Function
+
+    <Theory>
+    <InlineData("native", 0)>
+    <InlineData("modbus", 1)>
+    Public Sub AlarmsReachTheViewsTheHistoryAndThePanelCommands(ByVal StandIn As String, ByVal Protocol As Integer)
+        UI(Sub()
+               Using Panel As New PanelStandIn(StandIn)
+                   Execute(Database, String.Format("UPDATE T006_INTERFACES SET T006_S_PORT = '{0}', T006_I_PROTOCOLO = {1}, T006_I_WAKE = 1", Panel.PortName, Protocol))
+                   Dim Display As Func(Of String) = DisplayMessages()
+                   Dim Main As New frmMain With {.UserName = "Admin", .Language = "PORTUGUES"}
+                   Main.Show()
+                   Dim Item = Function(Name As String) Field(Of ToolStripMenuItem)(Main, "ToolStripMenuItem" & Name)
+                   Item("3_1").PerformClick()
+                   Try
+                       Assert.False(Item("4").Enabled)
+                       Assert.True(WaitUntil(Function() Tiles(Main).Where(Function(t) t.BackColor = Online).Count() = 2))
+
+                       Panel.Send("raise 1 5")
+                       Assert.True(WaitUntil(Function() Tiles(Main).Any(Function(t) t.BackColor = Alarmed)))
+                       Assert.True(WaitUntil(Function() Query(Database, "SELECT * FROM T010_HISTORICO").Rows.Count = 1))
+                       Dim Row As DataRow = Query(Database, "SELECT * FROM T010_HISTORICO").Rows(0)
+                       Assert.Equal({1L, 5L}, {CLng(Row("T007_I_CODIGO")), CLng(Row("T008_I_CODIGO"))})
+                       Assert.Equal(Today, CDate(Row("T010_D_DATA_ALARME")).Date)
+                       Pump(2)
+                       Assert.Equal(1, Query(Database, "SELECT * FROM T010_HISTORICO").Rows.Count)
+                       Assert.Equal(1, Field(Of DataGridView)(Main, "dgvMain").Rows.Count)
+                       ' The display hears announcer 1, alarm 5 in logical state 1.
+                       Assert.Contains(" " & ((1 << 16) Or (5 << 8) Or 1).ToString() & " ", Display())
+
+                       ' Acknowledge from the announcer's right-click menu.
+                       Dim Supervisory As Object = Field(Of Object)(Main, "Supervisory")
+                       Supervisory.GetType().GetField("AnnouncerSelection", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(Supervisory, CByte(1))
+                       Dim Menu As ContextMenuStrip = Tiles(Main)(0).ContextMenuStrip
+                       Assert.Equal("Reconhecer alarme", Menu.Items("AcknowledgeAlarm").Text)
+                       Menu.Items("AcknowledgeAlarm").PerformClick()
+                       Assert.True(WaitUntil(Function() Panel.State(1).Contains("""acknowledged"": [5]")))
+
+                       ' The display's request for the state is answered with every announcer.
+                       Dim Request As Message = Message.Create(Main.Handle, &H2710, IntPtr.Zero, IntPtr.Zero)
+                       GetType(frmMain).GetMethod("WndProc", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Main, New Object() {Request})
+                       Assert.Contains(" " & ((2 << 16) Or 1).ToString() & " ", Display())
+
+                       Panel.Send("off 2")
+                       Assert.True(WaitUntil(Function() Tiles(Main).Where(Function(t) t.BackColor = Online).Count() = 0 AndAlso Tiles(Main).Where(Function(t) t.BackColor = Alarmed).Count() = 1, 20))
+                   Finally
+                       Item("3_2").PerformClick()
+                   End Try
+                   Assert.True(Item("4").Enabled)
+               End Using
+           End Sub)
+    End Sub
+
+End Class
