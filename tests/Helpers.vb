@@ -192,11 +192,13 @@ End Class
 Public Class PanelStandIn
     Implements IDisposable
 
-    Public ReadOnly PortName As String = "/tmp/ttyTEST" & Guid.NewGuid().ToString("N").Substring(0, 8)
+    Public ReadOnly PortName As String
     Private ReadOnly Process As Process
 
-    Public Sub New(ByVal Protocol As String, Optional ByVal Addresses As String = "1,2")
-        Dim Info As New ProcessStartInfo("python3", String.Format("""{0}"" {1} --protocol {2} --addresses {3}", Path.Combine(BinFolder, "..", "stubs", "panel.py"), PortName, Protocol, Addresses))
+    ''' <summary>PortName is a fresh path, or one that the port lists show, such as /dev/ttyUSB7.</summary>
+    Public Sub New(ByVal Protocol As String, Optional ByVal Addresses As String = "1,2", Optional ByVal PortName As String = Nothing)
+        Me.PortName = If(PortName, "/tmp/ttyTEST" & Guid.NewGuid().ToString("N").Substring(0, 8))
+        Dim Info As New ProcessStartInfo("python3", String.Format("""{0}"" {1} --protocol {2} --addresses {3}", Path.Combine(BinFolder, "..", "stubs", "panel.py"), Me.PortName, Protocol, Addresses))
         Info.UseShellExecute = False
         Info.RedirectStandardInput = True
         Info.RedirectStandardOutput = True
