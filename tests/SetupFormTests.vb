@@ -1,0 +1,94 @@
+Imports System.IO
+Imports Software
+
+''' <summary>frmALARMES, frmCONFIGURACOES and frmReport.</summary>
+Public Class SetupFormTests
+
+    Private ReadOnly Database As String = FreshDatabase()
+
+    Private Sub Click(ByVal Form As Form, ByVal Button As String)
+        Field(Of ToolStripItem)(Form, Button).PerformClick()
+        Application.DoEvents()
+    End Sub
+
+    <Fact>
+    Public Sub AlarmsAreAddedWithTheNextNumberAndDeletedAfterConfirmation()
+        UI(Sub()
+               Using D As New Dialogs(DialogResult.Yes)
+                   Dim Alarms As New frmALARMES
+                   Alarms.Show()
+                   Application.DoEvents()
+                   Click(Alarms, "tsbAdd")
+                   Dim Detail As BindingSource = Field(Of BindingSource)(Alarms, "bsDetail")
+                   Assert.Equal(97L, CLng(Detail.Current("T008_I_CODIGO")))
+                   FindControl(Of TextBox)(Alarms, "TextBox3").Text = "Bomba parada"
+                   FindControl(Of ComboBox)(Alarms, "ComboBox1").SelectedIndex = 3
+                   Click(Alarms, "tsbSave")
+                   Dim Saved As DataTable = Query(Database, "SELECT * FROM T008_ALARMES WHERE T007_I_CODIGO = 1 AND T008_I_CODIGO = 97")
+                   Assert.Equal("Bomba parada", Saved.Rows(0)("T008_S_NOME"))
+                   Assert.Equal(4L, Saved.Rows(0)("T009_I_CODIGO"))
+
+                   Click(Alarms, "tsbDelete")
+                   Assert.Contains("remover", D.Messages.Last())
+                   Assert.Equal(0, Query(Database, "SELECT * FROM T008_ALARMES WHERE T007_I_CODIGO = 1 AND T008_I_CODIGO = 97").Rows.Count)
+               End Using
+           End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub CompanyReachesTheStatusBarAndAutoStartWritesTheShortcut()
+        UI(Sub()
+               Dim Startup As String = Environment.GetFolderPath(Environment.SpecialFolder.Startup)
+               Dim Folder As String = If(Startup = "", "/", Startup)
+               Dim Before As Integer = Directory.GetFiles(Folder, "*.lnk").Length
+               Dim Main As New frmMain With {.UserName = "Admin", .Language = "PORTUGUES"}
+               Main.Show()
+               Dim Configure = Sub(Company As String, AutoStart As Boolean)
+                                   Using D As New Dialogs
+                                       D.Handlers("frmCONFIGURACOES") = Sub(F)
+                                                                          Click(F, "tsbEdit")
+                                                                          FindControl(Of TextBox)(F, "TextBox1").Text = Company
+                                                                          FindControl(Of CheckBox)(F, "CheckBox1").Checked = AutoStart
+                                                                          Click(F, "tsbSave")
+                                                                      End Sub
+                                       Field(Of ToolStripMenuItem)(Main, "ToolStripMenuItem4_4").PerformClick()
+                                   End Using
+                               End Sub
+               Configure("Usina Norte", True)
+               Assert.Equal("Usina Norte", Field(Of StatusStrip)(Main, "StatusStrip").Items(0).Text)
+               Assert.Equal(True, Query(Database, "SELECT T011_S_AUTO_START FROM T011_CONFIGURACOES").Rows(0)(0))
+               Dim Shortcuts As String() = Directory.GetFiles(Folder, "*.lnk")
+               Assert.Equal(Before + 1, Shortcuts.Length)
+               Assert.Contains("Software.exe", String.Join("", Shortcuts.Select(Function(s) File.ReadAllText(s))))
+               Configure("Usina Sul", False)
+               Assert.Equal("Usina Sul", Field(Of StatusStrip)(Main, "StatusStrip").Items(0).Text)
+               Assert.Equal(Before, Directory.GetFiles(Folder, "*.lnk").Length)
+           End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ReportViewerPagesZoomsPrintsAndExports()
+        UI(Sub()
+               Dim Report As New frmReport
+               Dim Viewer As CrystalDecisions.Windows.Forms.CrystalReportViewer = Field(Of Object)(Report, "crvReport")
+               Viewer.Document.PageCount = 3
+               Report.PageText = "Página"
+               Report.OfText = "de"
+               Report.Show()
+               Report.Initialize()
+               Dim Label As ToolStripItem = Field(Of ToolStripItem)(Report, "tslCurrentPage")
+               Assert.Equal("Página 1 de 3", Label.Text)
+               Click(Report, "tsbNextPage")
+               Assert.Equal("Página 2 de 3", Label.Text)
+               Click(Report, "tsbLastPage")
+               Click(Report, "tsbNextPage")
+               Assert.Equal("Página 3 de 3", Label.Text)
+               Click(Report, "tsmiZoom3")
+               Assert.Equal(200, Viewer.ZoomLevel)
+               Click(Report, "tsbPrint")
+               Click(Report, "tsbExport")
+               Assert.Equal({1, 1}, {Viewer.PrintCount, Viewer.ExportCount})
+           End Sub)
+    End Sub
+
+End Class
