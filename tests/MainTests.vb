@@ -58,6 +58,29 @@ Public Class MainTests
     End Sub
 
     <Fact>
+    Public Sub HistoryFiltersByDateAnnouncerAndAlarm()
+        UI(Sub()
+               Execute(Database, "INSERT INTO T010_HISTORICO VALUES (1, 1, 1, 2, '2026-01-02 03:04:05', '2026-01-02 03:05:00', NULL, NULL, 0)")
+               Execute(Database, "INSERT INTO T010_HISTORICO VALUES (2, 1, 2, 2, '2026-02-03 03:04:05', '2026-02-03 03:05:00', NULL, NULL, 0)")
+               Execute(Database, "INSERT INTO T010_HISTORICO VALUES (3, 1, 2, 7, '2026-02-04 03:04:05', '2026-02-04 03:05:00', NULL, NULL, 0)")
+               Dim Main As frmMain = Open()
+               Dim Rows As BindingSource = Field(Of BindingSource)(Main, "bsMain")
+               Assert.Equal(3, Rows.Count)
+               Field(Of ComboBox)(Main, "ComboBox1").SelectedIndex = 1
+               Field(Of CheckBox)(Main, "CheckBox3").Checked = True
+               Assert.Equal(2, Rows.Count)
+               Field(Of ComboBox)(Main, "ComboBox2").SelectedIndex = 6
+               Field(Of CheckBox)(Main, "CheckBox4").Checked = True
+               Assert.Equal(1, Rows.Count)
+               Field(Of CheckBox)(Main, "CheckBox4").Checked = False
+               Field(Of DateTimePicker)(Main, "DateTimePicker2").Value = New DateTime(2026, 2, 3)
+               Field(Of CheckBox)(Main, "CheckBox2").Checked = True
+               Assert.Equal(1, Rows.Count)
+               Assert.Equal(2L, CLng(Rows(0)("T010_I_CODIGO")))
+           End Sub)
+    End Sub
+
+    <Fact>
     Public Sub ClearingTheHistoryAsksFirst()
         UI(Sub()
             Execute(Database, "INSERT INTO T010_HISTORICO VALUES (1, 1, 1, 2, '2026-01-02 03:04:05', '2026-01-02 03:05:00', NULL, NULL, 0)")
