@@ -72,6 +72,31 @@ Public Class PanelFormTests
     End Sub
 
     <Fact>
+    Public Sub SequencesAreWrittenAndReadBack()
+        UI(Sub()
+               Using Panel As New PanelStandIn("modbus"), D As New Dialogs
+                   UsePanel(Panel, 1)
+                   Dim Sequence As New frmSEQUENCIA
+                   Sequence.Show()
+                   Click(Sequence, "ToolStripButton1")
+                   Assert.True(WaitUntil(Function() D.Messages.Count = 1))
+                   Assert.Contains("Leitura realizada com sucesso.", D.Messages(0))
+                   FindControl(Of ComboBox)(Sequence, "ComboBox2").SelectedIndex = 2
+                   FindControl(Of ComboBox)(Sequence, "ComboBox4").SelectedIndex = 9
+                   Click(Sequence, "ToolStripButton2")
+                   Assert.True(WaitUntil(Function() D.Messages.Count = 2))
+                   Assert.Contains("Escrita realizada com sucesso.", D.Messages(1))
+                   ' Board 3, point 2 is alarm 18 (index 17).
+                   Assert.Contains("""sequence"": [" & String.Join(", ", Enumerable.Repeat("0", 17)) & ", 9, 0,", Panel.State(1))
+                   FindControl(Of ComboBox)(Sequence, "ComboBox4").SelectedIndex = 0
+                   Click(Sequence, "ToolStripButton1")
+                   Assert.True(WaitUntil(Function() D.Messages.Count = 3))
+                   Assert.Equal(9, FindControl(Of ComboBox)(Sequence, "ComboBox4").SelectedIndex)
+               End Using
+           End Sub)
+    End Sub
+
+    <Fact>
     Public Sub AMissingPortGivesAMessage()
         UI(Sub()
                Execute(Database, "UPDATE T006_INTERFACES SET T006_S_PORT = '/tmp/no-such-port'")
