@@ -150,7 +150,7 @@ Public Class LinkTests
                 Assert.True(M.Saw("polarity 1 NO") And M.Saw("existence 1 True"))
 
                 Panel.Send("raise 1 12")
-                Assert.True(WaitUntil(Function() M.Saw("logical 1 12 1") And M.Saw("event 1 12 " & DateTime.Now.ToString("MMdd"))))
+                Assert.True(WaitUntil(Function() M.Saw("logical 1 12 1") And M.Saw("event 1 12 " & DateTime.Now.ToString("MMdd")), 20), String.Join(";", M.Log))
 
                 M.ACM.SendCommand(1, cssACM.eCommand.AcknowledgeAlarm)
                 Assert.True(WaitUntil(Function() Panel.State(1).Contains("""acknowledged"": [12]")))

@@ -25,7 +25,7 @@ Public Class cssCI : Implements ifcCI : Implements IDisposable
     Private WithEvents SerialPort As New System.IO.Ports.SerialPort()
     Private WithEvents ComTimeout As New System.Timers.Timer()
     ' Mono never raises DataReceived, so this timer runs its handler while a read is pending.
-    Private WithEvents DataPoll As New System.Timers.Timer(2)
+    Private WithEvents DataPoll As New System.Timers.Timer(2) With {.AutoReset = False}
     Private WriteBuffer As Byte() = Nothing
     Private ReadBuffer As Byte() = Nothing
     ''' <summary>
@@ -66,7 +66,12 @@ Public Class cssCI : Implements ifcCI : Implements IDisposable
     End Sub
 
     Private Sub DataPoll_Elapsed(ByVal source As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles DataPoll.Elapsed
-        If ReadLength > 0 AndAlso SerialPort.IsOpen AndAlso SerialPort.BytesToRead > 0 Then SerialPort_DataReceived(SerialPort, Nothing)
+        ' One tick at a time, as DataReceived is raised one at a time; the next starts when this ends.
+        Try
+            If ReadLength > 0 AndAlso SerialPort.IsOpen AndAlso SerialPort.BytesToRead > 0 Then SerialPort_DataReceived(SerialPort, Nothing)
+        Finally
+            If SerialPort IsNot Nothing AndAlso SerialPort.IsOpen Then DataPoll.Start()
+        End Try
     End Sub
 
     Private Sub DataTimeout_Elapsed(ByVal source As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles ComTimeout.Elapsed
