@@ -63,4 +63,31 @@ Public Class SupervisionTests
            End Sub)
     End Sub
 
+    <Fact>
+    Public Sub TheSelectedAnnouncerIsShownByItsAddress()
+        UI(Sub()
+               Using Panel As New PanelStandIn("native", "1,5")
+                   Execute(Database, String.Format("UPDATE T006_INTERFACES SET T006_S_PORT = '{0}', T006_I_WAKE = 1", Panel.PortName))
+                   Execute(Database, "UPDATE T007_ANUNCIADORES SET T007_I_CODIGO = 5 WHERE T007_I_CODIGO = 2")
+                   Execute(Database, "UPDATE T008_ALARMES SET T007_I_CODIGO = 5 WHERE T007_I_CODIGO = 2")
+                   Dim Main As New frmMain With {.UserName = "Admin", .Language = "PORTUGUES"}
+                   Main.Show()
+                   Field(Of ToolStripMenuItem)(Main, "ToolStripMenuItem3_1").PerformClick()
+                   Try
+                       Assert.True(WaitUntil(Function() Tiles(Main).Where(Function(t) t.BackColor = Online).Count() = 2))
+                       Dim Combo As ToolStripComboBox = Field(Of ToolStripComboBox)(Main, "ToolStripComboBox1")
+                       Assert.Equal("Anunciador 05", Combo.Items(1))
+                       Field(Of TabControl)(Main, "TabControl1").SelectedIndex = 1
+                       Combo.SelectedIndex = 1
+                       Application.DoEvents()
+                       Dim Shown = Field(Of Panel)(Main, "Panel2").Controls.Cast(Of Control)().Where(Function(c) c.Visible).Select(Function(c) c.Name).ToList()
+                       Assert.NotEmpty(Shown)
+                       Assert.All(Shown, Sub(Name) Assert.EndsWith("05", Name))
+                   Finally
+                       Field(Of ToolStripMenuItem)(Main, "ToolStripMenuItem3_2").PerformClick()
+                   End Try
+               End Using
+           End Sub)
+    End Sub
+
 End Class
