@@ -19,7 +19,10 @@ Public Class SupervisionTests
         UI(Sub()
                Using Panel As New PanelStandIn(StandIn)
                    Execute(Database, String.Format("UPDATE T006_INTERFACES SET T006_S_PORT = '{0}', T006_I_PROTOCOLO = {1}, T006_I_WAKE = 1", Panel.PortName, Protocol))
+                   Execute(Database, "UPDATE T011_CONFIGURACOES SET T011_S_AUTO_SWITCH = 1")
                    Dim Display As Func(Of String) = DisplayMessages()
+                   Dim Exceptions As String = IO.Path.Combine(Environment.CurrentDirectory, "Exception.txt")
+                   If IO.File.Exists(Exceptions) Then IO.File.Delete(Exceptions)
                    Dim Main As New frmMain With {.UserName = "Admin", .Language = "PORTUGUES"}
                    Main.Show()
                    Dim Item = Function(Name As String) Field(Of ToolStripMenuItem)(Main, "ToolStripMenuItem" & Name)
@@ -28,9 +31,12 @@ Public Class SupervisionTests
                        Assert.False(Item("4").Enabled)
                        Assert.True(WaitUntil(Function() Tiles(Main).Where(Function(t) t.BackColor = Online).Count() = 2))
 
+                       Field(Of TabControl)(Main, "TabControl1").SelectedIndex = 3
                        Panel.Send("raise 1 5")
                        Assert.True(WaitUntil(Function() Tiles(Main).Any(Function(t) t.BackColor = Alarmed)))
                        Assert.True(WaitUntil(Function() Query(Database, "SELECT * FROM T010_HISTORICO").Rows.Count = 1))
+                       ' Auto switch brings the announcers forward on a new alarm.
+                       Assert.Equal(0, Field(Of TabControl)(Main, "TabControl1").SelectedIndex)
                        Dim Row As DataRow = Query(Database, "SELECT * FROM T010_HISTORICO").Rows(0)
                        Assert.Equal({1L, 5L}, {CLng(Row("T007_I_CODIGO")), CLng(Row("T008_I_CODIGO"))})
                        Assert.Equal(Today, CDate(Row("T010_D_DATA_ALARME")).Date)
@@ -55,6 +61,8 @@ Public Class SupervisionTests
 
                        Panel.Send("off 2")
                        Assert.True(WaitUntil(Function() Tiles(Main).Where(Function(t) t.BackColor = Online).Count() = 0 AndAlso Tiles(Main).Where(Function(t) t.BackColor = Alarmed).Count() = 1, 20))
+                       ' The time-outs of the silent panel are written to Exception.txt.
+                       Assert.Contains("Timeout", IO.File.ReadAllText(Exceptions))
                    Finally
                        Item("3_2").PerformClick()
                    End Try
