@@ -85,8 +85,11 @@ Public Class SupervisionTests
                        Assert.True(WaitUntil(Function() Tiles(Main).Where(Function(t) t.BackColor = Online).Count() = 2))
                        Dim Combo As ToolStripComboBox = Field(Of ToolStripComboBox)(Main, "ToolStripComboBox1")
                        Assert.Equal("Anunciador 05", Combo.Items(1))
-                       Field(Of TabControl)(Main, "TabControl1").SelectedIndex = 1
-                       Combo.SelectedIndex = 1
+                       ' Double-clicking announcer 5's tile selects it and shows its alarms.
+                       Dim Tile As Control = Tiles(Main).Single(Function(t) t.Name.EndsWith("05"))
+                       GetType(Control).GetMethod("OnMouseDoubleClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Tile, New Object() {New MouseEventArgs(MouseButtons.Left, 2, 5, 5, 0)})
+                       Assert.True(WaitUntil(Function() Combo.SelectedIndex = 1))
+                       Assert.Equal(1, Field(Of TabControl)(Main, "TabControl1").SelectedIndex)
                        Application.DoEvents()
                        Dim Shown = Field(Of Panel)(Main, "Panel2").Controls.Cast(Of Control)().Where(Function(c) c.Visible).Select(Function(c) c.Name).ToList()
                        Assert.NotEmpty(Shown)
