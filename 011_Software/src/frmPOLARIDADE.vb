@@ -406,7 +406,7 @@ Public Class frmPOLARIDADE
             'Abre a conexão
             AC.Open(PortName, BaudRate, DataBits, Parity, StopBits)
             'Faz a leitura da polaridade
-            AC.CMD_05(ComboBox1.SelectedIndex + 1)
+            ReadBoards(AC, ComboBox1.SelectedIndex + 1)
         Catch Ex As Exception
             'Reseta o cursors
             Cursor = Windows.Forms.Cursors.Default
@@ -447,7 +447,7 @@ Public Class frmPOLARIDADE
             'Escreve a polaridade
             For I = 0 To 11
                 ' The bank index is zero-based while the output number is one-based.
-                AC.CMD_14(ComboBox1.SelectedIndex + 1, I, Polarity(I))
+                WriteBoard(AC, ComboBox1.SelectedIndex + 1, I, Polarity(I))
             Next
         Catch Ex As Exception
             'Reseta o cursors
@@ -518,7 +518,7 @@ Public Class frmPOLARIDADE
 
     ''' <summary>
     ''' This runs as each frame is sent. Byte 2 of the frame is the command code that Read and Idle
-    ''' use to tell a read (5) from a write (20). Timeout is cleared here, so Idle sees True only
+    ''' use to tell a read (ReadCode) from a write (WriteCode). Timeout is cleared here, so Idle sees True only
     ''' when a timeout came after the most recent frame sent.
     ''' </summary>
     Private Sub AC_OnWrite(ByVal Port As String, ByVal Buffer() As Byte, ByVal CommTimer As Double) Handles AC.OnWrite
@@ -574,7 +574,7 @@ Public Class frmPOLARIDADE
 
     Private Sub Read(ByVal Buffer() As Byte, ByVal CommTimer As Double)
         Try
-            If Command = 5 Then
+            If Command = ReadCode Then
                 Dim I As Integer
                 'Preenche o array de análise com o conteúdo lido
                 For I = 0 To 11
@@ -597,7 +597,7 @@ Public Class frmPOLARIDADE
             ' After a read, the combo handler is rerun with Nothing arguments to redraw the
             ' buttons from the new Polarity. This works because the handler ignores sender and e.
             ' Any other command code shows no dialog, but the form is still re-enabled.
-            If Command = 5 Then
+            If Command = ReadCode Then
                 ComboBox1To2_SelectedIndexChanged(Nothing, Nothing)
                 If Not Failure Then
                     'Mostra dialog de leitura feita com sucesso
@@ -606,7 +606,7 @@ Public Class frmPOLARIDADE
                     'Mostra dialog de erro de leitura
                     MsgBox(MessageBoxText2(), vbCritical, MessageBoxTitle2())
                 End If
-            ElseIf Command = 20 Then
+            ElseIf Command = WriteCode Then
                 If Not Failure Then
                     'Mostra dialog de sucesso
                     MsgBox(MessageBoxText3(), vbInformation, MessageBoxTitle1())
@@ -731,4 +731,28 @@ Public Class frmPOLARIDADE
     ''' </summary>
     Private Delegate Sub Read_Delegate(ByVal Buffer() As Byte, ByVal CommTimer As Double)
     Private Delegate Sub Idle_Delegate(ByVal Failure As Boolean)
+
+    ''' <summary>
+    ''' The commands that read the twelve board bytes (5, polarity) and write one board (&H14).
+    ''' frmEXISTENCIA is this form on the existence mask, with its own commands.
+    ''' </summary>
+    Protected Overridable ReadOnly Property ReadCode() As Byte
+        Get
+            Return 5
+        End Get
+    End Property
+
+    Protected Overridable ReadOnly Property WriteCode() As Byte
+        Get
+            Return &H14
+        End Get
+    End Property
+
+    Protected Overridable Sub ReadBoards(ByVal AC As cssAC, ByVal Address As Byte)
+        AC.CMD_05(Address)
+    End Sub
+
+    Protected Overridable Sub WriteBoard(ByVal AC As cssAC, ByVal Address As Byte, ByVal Board As Byte, ByVal Mask As Byte)
+        AC.CMD_14(Address, Board, Mask)
+    End Sub
 End Class
