@@ -21,6 +21,7 @@ import datetime
 import json
 import os
 import select
+import signal
 import sys
 import time
 import tty
@@ -58,7 +59,8 @@ class Panel:
         self.buzzer = False
         self.led_test = False
         self.input_test = False
-        self.log = []                                   # newest first; [alarm, entry bytearray]
+        self.log = []                                   # finished events, newest first
+        self.pending = {}                               # alarm -> its entry until rearmed
         self.powered = True
 
     def now(self):
@@ -68,12 +70,6 @@ class Panel:
         t = self.now()
         entry[offset:offset + 3] = bytes([bcd(t.hour), bcd(t.minute), bcd(t.second)])
 
-    def entry_of(self, alarm):
-        for index, entry in self.log:
-            if index == alarm:
-                return entry
-        return None
-
     def raise_alarm(self, alarm):
         if self.active[alarm]:
             return
@@ -82,22 +78,21 @@ class Panel:
         self.acknowledged[alarm] = False
         self.output[alarm] = True
         self.buzzer = True
-        t = self.now()
-        entry = bytearray(16)
-        entry[0] = alarm
-        entry[1], entry[2] = bcd(t.month), bcd(t.day)
-        self.stamp(entry, 3)
-        entry[15] = self.sequence[alarm]
-        self.log.insert(0, (alarm, entry))
-        del self.log[2048:]
+        if alarm not in self.pending:
+            t = self.now()
+            entry = bytearray(16)
+            entry[0] = alarm
+            entry[1], entry[2] = bcd(t.month), bcd(t.day)
+            self.stamp(entry, 3)
+            entry[15] = self.sequence[alarm]
+            self.pending[alarm] = entry
 
     def clear_alarm(self, alarm):
         if not self.active[alarm]:
             return
         self.active[alarm] = False
-        entry = self.entry_of(alarm)
-        if entry is not None:
-            self.stamp(entry, 9)
+        if alarm in self.pending:
+            self.stamp(self.pending[alarm], 9)
 
     def command(self, code):
         if code == 0x0A:
@@ -110,18 +105,20 @@ class Panel:
             for alarm in range(96):
                 if self.alarmed[alarm] and not self.acknowledged[alarm]:
                     self.acknowledged[alarm] = True
-                    entry = self.entry_of(alarm)
-                    if entry is not None:
-                        self.stamp(entry, 6)
+                    if alarm in self.pending:
+                        self.stamp(self.pending[alarm], 6)
             self.buzzer = False
         elif code == 0x0E:                              # rearm what has normalised
             for alarm in range(96):
                 if self.alarmed[alarm] and self.acknowledged[alarm] and not self.active[alarm]:
                     self.alarmed[alarm] = False
                     self.output[alarm] = False
-                    entry = self.entry_of(alarm)
-                    if entry is not None:
+                    # The event is logged once, finished, and never rewritten.
+                    if alarm in self.pending:
+                        entry = self.pending.pop(alarm)
                         self.stamp(entry, 12)
+                        self.log.insert(0, bytes(entry))
+                        del self.log[2048:]
         elif code == 0x0F:
             self.buzzer = False
 
@@ -158,7 +155,7 @@ class Panel:
         return bytes(1 if self.alarmed[board * 8 + n] else 0 for n in range(8))
 
     def event(self, number):
-        return bytes(self.log[number][1]) if number < len(self.log) else bytes(16)
+        return self.log[number] if number < len(self.log) else bytes(16)
 
     def state(self):
         return {'existence': list(self.existence), 'polarity': list(self.polarity),
@@ -324,6 +321,9 @@ def main():
     panels = {int(a): Panel() for a in args.addresses.split(',')}
     frame, reply = (native_frame, native_reply) if args.protocol == 'native' else (modbus_frame, modbus_reply)
 
+    # Stopped by a signal (kill, pkill, a closed terminal), it still removes its link.
+    signal.signal(signal.SIGTERM, lambda *_: sys.exit(0))
+    signal.signal(signal.SIGHUP, lambda *_: sys.exit(0))
     master, slave = os.openpty()
     tty.setraw(master)
     tty.setraw(slave)
@@ -332,26 +332,31 @@ def main():
     os.symlink(os.ttyname(slave), args.path)
     print('ready', args.path, flush=True)
     buf = bytearray()
-    inputs = [master, sys.stdin]
+    lines = b''
+    stdin = sys.stdin.fileno()
+    inputs = [master, stdin]
     try:
         while True:
             ready, _, _ = select.select(inputs, [], [], 1.0)
-            if sys.stdin in ready:
-                line = sys.stdin.readline()
-                if not line:
-                    inputs.remove(sys.stdin)
-                    continue
-                words = line.split()
-                if len(words) >= 2 and int(words[1]) in panels:
-                    panel = panels[int(words[1])]
-                    if words[0] == 'raise':
-                        panel.raise_alarm(int(words[2]) - 1)
-                    elif words[0] == 'clear':
-                        panel.clear_alarm(int(words[2]) - 1)
-                    elif words[0] in ('off', 'on'):
-                        panel.powered = words[0] == 'on'
-                    elif words[0] == 'dump':
-                        print(json.dumps(panel.state()), flush=True)
+            if stdin in ready:
+                # Every line that has arrived is handled now, not one per wake-up.
+                data = os.read(stdin, 4096)
+                if not data:
+                    inputs.remove(stdin)
+                lines += data
+                *complete, lines = lines.split(b'\n')
+                for line in complete:
+                    words = line.decode().split()
+                    if len(words) >= 2 and int(words[1]) in panels:
+                        panel = panels[int(words[1])]
+                        if words[0] == 'raise':
+                            panel.raise_alarm(int(words[2]) - 1)
+                        elif words[0] == 'clear':
+                            panel.clear_alarm(int(words[2]) - 1)
+                        elif words[0] in ('off', 'on'):
+                            panel.powered = words[0] == 'on'
+                        elif words[0] == 'dump':
+                            print(json.dumps(panel.state()), flush=True)
             if master in ready:
                 buf += os.read(master, 4096)
                 while buf:
@@ -366,7 +371,7 @@ def main():
                     if answer is not None:
                         time.sleep(0.005)
                         os.write(master, answer)
-    except KeyboardInterrupt:
+    except (KeyboardInterrupt, SystemExit):
         pass
     finally:
         os.remove(args.path)

@@ -118,11 +118,26 @@ Public Module Helpers
         Return Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Name = Name AndAlso Not f.IsDisposed)
     End Function
 
+    ''' <summary>
+    ''' Closes every form as the user would, so that their FormClosing stops their ports and
+    ''' timers, and stops the blink timer of each main window's views.
+    ''' </summary>
     Public Sub CloseAll()
         ' Updates that the link threads queued may still arrive and show a message.
         Using D As New Dialogs
+            ' A link thread may still be handing a reply's events to a form after Stop: a form
+            ' closed under it shows an error from that thread, which Mono's X11 driver can
+            ' deadlock on. So the forms close once no pool thread is at work.
+            WaitUntil(Function()
+                          Dim Free, Max, IO As Integer
+                          ThreadPool.GetAvailableThreads(Free, IO)
+                          ThreadPool.GetMaxThreads(Max, IO)
+                          Return Free = Max
+                      End Function)
             Pump(0.3)
-            For Each Form As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            For Each Form As Form In Application.OpenForms.Cast(Of Form)().OrderBy(Function(f) TypeOf f Is Software.frmMain).ToList()
+                If TypeOf Form Is Software.frmMain Then Field(Of IDisposable)(Form, "Supervisory").Dispose()
+                If Not Form.IsDisposed Then Form.Close()
                 Form.Dispose()
             Next
             Pump(0.3)
@@ -220,10 +235,11 @@ Public Class PanelStandIn
         Return Process.StandardOutput.ReadLine()
     End Function
 
+    ''' <summary>Stops the stand-in with SIGTERM (Mono's Kill sends SIGKILL), so that it removes its link.</summary>
     Public Sub [Stop]()
         If Not Process.HasExited Then
             Process.StandardInput.Close()
-            Process.Kill()
+            Process.Start("kill", Process.Id.ToString()).WaitForExit()
             Process.WaitForExit()
         End If
     End Sub

@@ -71,6 +71,11 @@ Public Class LinkTests
                       L.AC.CMD_14(1, 3, &H5A) : L.AC.CMD_15(1, 4, &HF0) : L.AC.CMD_16(1, 2, 5, cssAC.eSequence.M5)
                       L.AC.CMD_17(1, Clock) : L.AC.CMD_12(1, 21) : L.AC.CMD_11(1, cssAC.eOscillator.Disabled)
                   End Sub)
+            ' The event is logged once it is finished: acknowledged, normalised and rearmed.
+            Panel.Send("clear 1 10")
+            L.Run(Sub()
+                      L.AC.CMD_0D(1) : L.AC.CMD_0E(1)
+                  End Sub)
             Dim Back = L.Run(Sub()
                                  L.AC.CMD_05(1) : L.AC.CMD_06(1) : L.AC.CMD_07(1, 2) : L.AC.CMD_09(1) : L.AC.CMD_13(1, 0)
                              End Sub)
@@ -150,10 +155,13 @@ Public Class LinkTests
                 Assert.True(M.Saw("polarity 1 NO") And M.Saw("existence 1 True"))
 
                 Panel.Send("raise 1 12")
-                Assert.True(WaitUntil(Function() M.Saw("logical 1 12 1") And M.Saw("event 1 12 " & DateTime.Now.ToString("MMdd")), 20), String.Join(";", M.Log))
+                Assert.True(WaitUntil(Function() M.Saw("logical 1 12 1"), 20), String.Join(";", M.Log))
 
                 M.ACM.SendCommand(1, cssACM.eCommand.AcknowledgeAlarm)
                 Assert.True(WaitUntil(Function() Panel.State(1).Contains("""acknowledged"": [12]")))
+                Panel.Send("clear 1 12")
+                M.ACM.SendCommand(1, cssACM.eCommand.RearmAlarm)
+                Assert.True(WaitUntil(Function() M.Saw("event 1 12 " & DateTime.Now.ToString("MMdd")), 20), String.Join(";", M.Log))
 
                 Panel.Send("off 1")
                 Assert.True(WaitUntil(Function() M.Saw("offline 1")))

@@ -122,14 +122,18 @@ Public Class PanelFormTests
                    Dim Ports As ComboBox = FindControl(Of ComboBox)(Bench, "ComboBox1")
                    Ports.SelectedItem = Panel.PortName
                    Click(Bench, "ToolStripButton1")
-                   FindControl(Of ListBox)(Bench, "ListBox2").SelectedIndex = 5
-                   Click(Bench, "ToolStripButton3")
-                   Dim Log As ListBox = FindControl(Of ListBox)(Bench, "ListBox3")
-                   Assert.True(WaitUntil(Function() Log.Items.Cast(Of String)().Any(Function(l) l.Contains("<- RxD - 0x"))), String.Join("|", D.Messages))
-                   Assert.Contains(Log.Items.Cast(Of String)(), Function(l) l.Contains("-> TxD - 0x"))
-                   Click(Bench, "ToolStripButton4")
-                   Assert.Empty(Log.Items)
-                   Click(Bench, "ToolStripButton2")
+                   Try
+                       FindControl(Of ListBox)(Bench, "ListBox2").SelectedIndex = 5
+                       Click(Bench, "ToolStripButton3")
+                       Dim Log As ListBox = FindControl(Of ListBox)(Bench, "ListBox3")
+                       Assert.True(WaitUntil(Function() Log.Items.Cast(Of String)().Any(Function(l) l.Contains("<- RxD - 0x"))), String.Join("|", D.Messages))
+                       Assert.Contains(Log.Items.Cast(Of String)(), Function(l) l.Contains("-> TxD - 0x"))
+                       Click(Bench, "ToolStripButton4")
+                       Assert.Empty(Log.Items)
+                   Finally
+                       ' The bench keeps its port open when it is closed while connected.
+                       Click(Bench, "ToolStripButton2")
+                   End Try
                    Assert.Empty(D.Messages)
                End Using
            End Sub)

@@ -57,7 +57,8 @@ Public Class StartTests
                     If P IsNot Nothing AndAlso Not P.HasExited Then P.Kill()
                 Next
                 Process.Start("pkill", "-f ""mono Software.exe""").WaitForExit()
-                Process.Start("pkill", "-f ""panel.py /tmp/ttyPANEL""").WaitForExit()
+                Process.Start("pkill", "-f ""panel.py /dev/ttyUSB0""").WaitForExit()
+                Process.Start("pkill", "-f ""tail -f /tmp/panel.in""").WaitForExit()
             End Try
            End Sub)
     End Sub

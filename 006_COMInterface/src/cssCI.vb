@@ -66,11 +66,11 @@ Public Class cssCI : Implements ifcCI : Implements IDisposable
     End Sub
 
     Private Sub DataPoll_Elapsed(ByVal source As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles DataPoll.Elapsed
-        ' One tick at a time, as DataReceived is raised one at a time; the next starts when this ends.
+        ' Read starts the first tick; each tick starts the next while that read still waits.
         Try
             If ReadLength > 0 AndAlso SerialPort.IsOpen AndAlso SerialPort.BytesToRead > 0 Then SerialPort_DataReceived(SerialPort, Nothing)
         Finally
-            If SerialPort IsNot Nothing AndAlso SerialPort.IsOpen Then DataPoll.Start()
+            If ReadLength > 0 AndAlso SerialPort IsNot Nothing AndAlso SerialPort.IsOpen Then DataPoll.Start()
         End Try
     End Sub
 
@@ -344,7 +344,6 @@ Public Class cssCI : Implements ifcCI : Implements IDisposable
             SerialPort.Parity = Parity
             SerialPort.StopBits = StopBits
             SerialPort.Open()
-            DataPoll.Start()
         Catch ex As Exception
             Throw New Exception("Class cssCI: Sub Open" & Chr(13) & Chr(10) & ex.Message)
         End Try
@@ -400,6 +399,7 @@ Public Class cssCI : Implements ifcCI : Implements IDisposable
             ' DataReceived ignores incoming data.
             If ReadLength > 0 Then Throw New Exception("Read operetion in progress.")
             ReadLength = Count
+            If Count > 0 Then DataPoll.Start()
             ' With Timeout 0 or omitted, no timer is started and the read waits until enough
             ' bytes arrive.
             If Timeout > 0 Then

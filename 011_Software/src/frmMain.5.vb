@@ -331,7 +331,6 @@ Partial Public Class frmMain
         ' Set before DataSource so binding does not create a column for every field; only the
         ' columns added below appear.
         dgvMain.AutoGenerateColumns = False
-        dgvMain.DataSource = bsMain
 
         Call cceMain.AddDataGridViewBinding(dgvMain, "T010_I_CODIGO", 100)
         dgvMain.Columns("T010_I_CODIGO").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
@@ -362,8 +361,14 @@ Partial Public Class frmMain
         Call cceMain.AddDataGridViewBinding(dgvMain, "T010_I_SEQUENCIA", 100)
         dgvMain.Columns("T010_I_SEQUENCIA").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
 
-        ' Newest alarms come first.
+        ' Bound once its columns stand: Mono fills no cells of columns added to a grid already
+        ' bound, which a second Run meets.
+        dgvMain.DataSource = bsMain
+
+        ' Newest alarms come first. Mono's bound grid leaves the list unsorted, so the binding
+        ' source sorts it as well.
         dgvMain.Sort(dgvMain.Columns("T010_D_DATA_ALARME"), System.ComponentModel.ListSortDirection.Descending)
+        bsMain.Sort = "T010_D_DATA_ALARME DESC"
 
     End Sub
 
