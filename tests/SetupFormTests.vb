@@ -36,6 +36,50 @@ Public Class SetupFormTests
     End Sub
 
     <Fact>
+    Public Sub TheNameFiltersFollowALaterRow()
+        Execute(Database, "INSERT INTO T007_ANUNCIADORES VALUES (1, 3, 'Bombas', 'BB', 'Casa de bombas', 1)")
+        Execute(Database, "INSERT INTO T008_ALARMES VALUES (1, 3, 1, 1, 'Nível baixo', 'NB', 'Nível baixo')")
+        UI(Sub()
+               Using D As New Dialogs
+                   Dim Alarms As New frmALARMES
+                   Alarms.Show()
+                   Application.DoEvents()
+                   Dim Master As BindingSource = Field(Of BindingSource)(Alarms, "bsMaster")
+                   Dim Detail As BindingSource = Field(Of BindingSource)(Alarms, "bsDetail")
+                   Dim Grid As DataGridView = FindControl(Of DataGridView)(Alarms, "dgvMaster")
+                   Master.Position = 1
+                   FindControl(Of TextBox)(Alarms, "TextBox2").Text = "Bom"
+                   Assert.True(WaitUntil(Function() Master.Count = 1 AndAlso Detail.Count = 1, 5))
+                   Assert.Equal("Bombas", Master.Current("T007_S_NOME"))
+                   Assert.Equal("Nível baixo", Detail.Current("T008_S_NOME"))
+                   ' A click on the filtered row, as the mouse gives it.
+                   Dim Cell As Rectangle = Grid.GetCellDisplayRectangle(1, 0, False)
+                   GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Grid, New Object() {New MouseEventArgs(MouseButtons.Left, 1, Cell.X + 5, Cell.Y + 5, 0)})
+
+                   ' The alarm filter, with the last alarm of announcer 1 current.
+                   FindControl(Of TextBox)(Alarms, "TextBox2").Text = ""
+                   Assert.True(WaitUntil(Function() Master.Count = 3, 5))
+                   Master.Position = 0
+                   Click(Alarms, "tsbMoveLast")
+                   FindControl(Of TextBox)(Alarms, "TextBox6").Text = "Alarme 1"
+                   Assert.True(WaitUntil(Function() Detail.Count = 10, 5))
+                   Assert.StartsWith("Alarme 1", CStr(Detail.Current("T008_S_NOME")))
+                   Click(Alarms, "tsbMoveFirst")
+                   FindControl(Of TextBox)(Alarms, "TextBox6").Text = "zzz"
+                   Assert.True(WaitUntil(Function() Detail.Count = 0, 5))
+                   Application.DoEvents()
+                   Assert.False(Field(Of ToolStripItem)(Alarms, "tsbEdit").Enabled)
+                   Assert.False(Field(Of ToolStripItem)(Alarms, "tsbMoveLast").Enabled)
+                   Assert.Equal("Registro 0 de 0", Field(Of ToolStripItem)(Alarms, "tslCurrentRecord").Text)
+                   FindControl(Of TextBox)(Alarms, "TextBox6").Text = ""
+                   Assert.True(WaitUntil(Function() Detail.Count = 96, 5))
+                   Assert.True(Field(Of ToolStripItem)(Alarms, "tsbEdit").Enabled)
+                   Assert.True(D.Messages.Count = 0, String.Join("|", D.Messages))
+               End Using
+           End Sub)
+    End Sub
+
+    <Fact>
     Public Sub CompanyReachesTheStatusBarAndAutoStartWritesTheShortcut()
         UI(Sub()
                Dim Startup As String = Environment.GetFolderPath(Environment.SpecialFolder.Startup)

@@ -340,7 +340,9 @@ Public Class frmALARMES
     End Sub
 
     Private Sub OnChangeMasterRecordEvent(ByVal Count As Integer, ByVal Position As Integer) Handles Me.OnChangeMasterRecord
-        ' Moving to another annunciator filters the alarm list again.
+        ' Moving to another annunciator filters the alarm list again, from its first alarm (as
+        ' in UpdateMasterFilter).
+        bsDetail.MoveFirst()
         UpdateDetailFilter()
     End Sub
     Private Sub OnChangeDetailRecordEvent(ByVal Count As Integer, ByVal Position As Integer) Handles Me.OnChangeDetailRecord
@@ -528,6 +530,8 @@ Public Class frmALARMES
 
             'Atualiza o filtro
             UpdateMasterFilter()
+            ' As in tmrDetail_Tick, for the alarm list that follows the announcers.
+            If bsDetail.Count = 0 Then OnChangeDetailRecordEvent(0, -1) : cceMasterDetail.EnablingEngine.View(Me, bsDetail)
 
         Catch ex As Exception
             CatchException(ex, "Class frmALARMES: Sub tmrMaster_Tick")
@@ -551,7 +555,12 @@ Public Class frmALARMES
             SetCursor(Cursors.WaitCursor)
 
             'Atualiza o filtro
+            ' From the first alarm, as in UpdateMasterFilter.
+            bsDetail.MoveFirst()
             UpdateDetailFilter()
+            ' Mono raises no CurrentChanged when a filter empties the alarm list, so the record
+            ' label and the tool-bar are brought up to it here.
+            If bsDetail.Count = 0 Then OnChangeDetailRecordEvent(0, -1) : cceMasterDetail.EnablingEngine.View(Me, bsDetail)
 
         Catch ex As Exception
             CatchException(ex, "Class frmALARMES: Sub tmrDetail_Tick")
@@ -570,6 +579,9 @@ Public Class frmALARMES
     'Atualiza o Filtro do DataGridView
     Private Sub UpdateMasterFilter()
 
+        ' The first row is made current before the filter: Mono's BindingSource keeps a Position
+        ' past the end of the filtered list and then raises no CurrentChanged.
+        bsMaster.MoveFirst()
         ' An empty search box removes the filter and all supervised annunciators are shown.
         If TextBox2.Text = "" Then
             bsMaster.Filter = ""
