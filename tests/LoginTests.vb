@@ -41,6 +41,28 @@ Public Class LoginTests
     End Sub
 
     <Fact>
+    Public Sub AUserWhoseNameDiffersFromTheLoginGetsTheMenusOfItsLevel()
+        Execute(Database, "INSERT INTO T003_NIVEIS_DE_ACESSO VALUES (2, 'Operador')")
+        Execute(Database, "INSERT INTO T004_PRIVILEGIOS_DE_ACESSO SELECT T001_I_CODIGO, 2, T001_S_NOME NOT IN ('frmRELOGIO', 'frmAMC'), 1, 1, 1, 1 FROM T001_FORMULARIOS")
+        Execute(Database, "INSERT INTO T005_USUARIOS VALUES (3, 2, 'Operador Um', 'oper', 'op123')")
+        UI(Sub()
+            ShowLogin()
+            Box("TextBox1").Text = "oper"
+            Box("TextBox2").Text = "op123"
+            Using D As New Dialogs
+                FindControl(Of Button)(Login, "Button1").PerformClick()
+                Assert.True(WaitUntil(Function() OpenForm("frmMain") IsNot Nothing AndAlso OpenForm("frmMain").Visible))
+                Pump(0.5)
+                Assert.Empty(D.Messages)
+            End Using
+            Dim Main As frmMain = CType(OpenForm("frmMain"), frmMain)
+            Assert.Equal("Operador Um", Main.UserName)
+            Assert.False(Field(Of ToolStripMenuItem)(Main, "ToolStripMenuItem5_1").Available)
+            Assert.True(Field(Of ToolStripMenuItem)(Main, "ToolStripMenuItem5_2").Available)
+           End Sub)
+    End Sub
+
+    <Fact>
     Public Sub EscapeClosesTheLogin()
         UI(Sub()
             ShowLogin()

@@ -53,7 +53,8 @@ Public Class MainTests
                 D.Handlers("frmSOBRE") = Sub(About) Seen = About.Text & "|" & FindControl(Of Label)(About, "Label3").Text
                 Item(Main, "7").PerformClick()
             End Using
-            Assert.Equal("Sobre|Versão " & GetType(frmMain).Assembly.GetName().Version.ToString(), Seen)
+            ' The version that Software's build declares.
+            Assert.Equal("Sobre|Versão 1.0.0.0", Seen)
            End Sub)
     End Sub
 

@@ -124,7 +124,7 @@ Public Class frmLogin
                 Me.Opacity = 0
                 Me.Hide()
                 frmMain.Language = Language()
-                frmMain.UserName = TextBox1.Text
+                frmMain.UserName = ValidatedUserName(TextBox1.Text)
                 frmMain.Show()
             Else
                 MsgBox(MessageBoxText(1), MsgBoxStyle.Critical, MessageBoxTitle(1))
@@ -361,6 +361,26 @@ Public Class frmLogin
         Dim Result As Boolean = CBool(dsMain.Tables("AUTENTICACAO").Rows(0).Item(0))
 
         Return Result
+    End Function
+    ''' <summary>
+    ''' The name (T005_S_NOME) of the user with this login: the main window and every form read
+    ''' their privileges by that name.
+    ''' </summary>
+    Private Function ValidatedUserName(ByVal Login As String) As String
+        Dim bdbConnection As System.Data.Common.DbConnection = Nothing
+        Dim bdbCommand As System.Data.Common.DbCommand = Nothing
+        Dim bdbTransaction As System.Data.Common.DbTransaction = Nothing
+        Try
+            Call cdbiMain.QueryConnect(bdbConnection, bdbCommand, bdbTransaction)
+            bdbCommand.CommandText = "SELECT T005_S_NOME FROM T005_USUARIOS WHERE T005_S_LOGIN = @LOGIN"
+            Dim Parameter As System.Data.Common.DbParameter = bdbCommand.CreateParameter()
+            Parameter.ParameterName = "@LOGIN"
+            Parameter.Value = Login
+            bdbCommand.Parameters.Add(Parameter)
+            Return CStr(bdbCommand.ExecuteScalar())
+        Finally
+            Call cdbiMain.QueryDisconnect(bdbConnection, bdbCommand)
+        End Try
     End Function
 #End Region
 End Class
