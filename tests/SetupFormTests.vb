@@ -56,6 +56,12 @@ Public Class SetupFormTests
                    Dim Cell As Rectangle = Grid.GetCellDisplayRectangle(1, 0, False)
                    GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Grid, New Object() {New MouseEventArgs(MouseButtons.Left, 1, Cell.X + 5, Cell.Y + 5, 0)})
 
+                   ' No announcer matches: no alarm either, and nothing to edit.
+                   FindControl(Of TextBox)(Alarms, "TextBox2").Text = "zzz"
+                   Assert.True(WaitUntil(Function() Master.Count = 0 AndAlso Detail.Count = 0, 5))
+                   Application.DoEvents()
+                   Assert.False(Field(Of ToolStripItem)(Alarms, "tsbEdit").Enabled)
+
                    ' The alarm filter, with the last alarm of announcer 1 current.
                    FindControl(Of TextBox)(Alarms, "TextBox2").Text = ""
                    Assert.True(WaitUntil(Function() Master.Count = 3, 5))

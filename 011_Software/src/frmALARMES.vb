@@ -530,7 +530,8 @@ Public Class frmALARMES
 
             'Atualiza o filtro
             UpdateMasterFilter()
-            ' As in tmrDetail_Tick, for the alarm list that follows the announcers.
+            ' As in tmrDetail_Tick: with no announcer left, the alarm list follows it here.
+            If bsMaster.Count = 0 Then OnChangeMasterRecordEvent(0, -1)
             If bsDetail.Count = 0 Then OnChangeDetailRecordEvent(0, -1) : cceMasterDetail.EnablingEngine.View(Me, bsDetail)
 
         Catch ex As Exception
