@@ -11,6 +11,7 @@ Lines on standard input drive the alarms:
     raise P A    alarm A (1..96) of panel P goes active
     clear P A    alarm A of panel P normalises
     off P / on P panel P stops / starts answering
+    noise P      the next reply on the line arrives with its checksum (or CRC) spoiled
     dump P       prints the panel's state as one JSON line (for tests)
 
 Usage: panel.py PATH [--protocol native|modbus] [--addresses 1,2]
@@ -305,7 +306,7 @@ def modbus_reply(panels, req):
         return bytes(req)
     elif fc == 0x10 and start == 23001:
         panel.set_clock([req[8 + 2 * n] for n in range(7)])
-        return bytes(req)
+        return bytes(req[:6]) + crc16(req[:6])
     else:
         return None
     frame = bytes(req[:2]) + body
@@ -333,6 +334,7 @@ def main():
     print('ready', args.path, flush=True)
     buf = bytearray()
     lines = b''
+    noise = False
     stdin = sys.stdin.fileno()
     inputs = [master, stdin]
     try:
@@ -355,6 +357,8 @@ def main():
                             panel.clear_alarm(int(words[2]) - 1)
                         elif words[0] in ('off', 'on'):
                             panel.powered = words[0] == 'on'
+                        elif words[0] == 'noise':
+                            noise = True
                         elif words[0] == 'dump':
                             print(json.dumps(panel.state()), flush=True)
             if master in ready:
@@ -369,6 +373,8 @@ def main():
                     request, buf = bytes(buf[:length]), buf[length:]
                     answer = reply(panels, request)
                     if answer is not None:
+                        if noise:
+                            answer, noise = answer[:-1] + bytes([answer[-1] ^ 0xFF]), False
                         time.sleep(0.005)
                         os.write(master, answer)
     except (KeyboardInterrupt, SystemExit):

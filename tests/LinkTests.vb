@@ -13,6 +13,7 @@ Public Class LinkTests
         Public WithEvents AC As cssAC
         Public ReadOnly Replies As New ConcurrentQueue(Of Byte())
         Public Timeouts As Integer
+        Public ReadOnly Errors As New ConcurrentQueue(Of String)
         Public Idle As New Threading.AutoResetEvent(False)
 
         Public Sub New(ByVal Panel As PanelStandIn, ByVal Protocol As cssAC.eProtocol)
@@ -23,6 +24,9 @@ Public Class LinkTests
 
         Private Sub AC_OnRead(ByVal Port As String, ByVal Buffer() As Byte, ByVal CommTimer As Double) Handles AC.OnRead
             Replies.Enqueue(Buffer)
+        End Sub
+        Private Sub AC_OnException(ByVal Port As String, ByVal Ex As Exception) Handles AC.OnException
+            Errors.Enqueue(Ex.Message)
         End Sub
         Private Sub AC_OnTimeout(ByVal Port As String) Handles AC.OnTimeout
             Timeouts += 1
@@ -88,6 +92,56 @@ Public Class LinkTests
             ' Event 0: alarm index 9, raised today.
             Assert.Equal(CByte(9), Back(4)(3))
             Assert.Equal(New Byte() {CByte((Today.Month \ 10) * 16 + Today.Month Mod 10), CByte((Today.Day \ 10) * 16 + Today.Day Mod 10)}, Back(4).Skip(4).Take(2).ToArray())
+            Assert.Equal(0, L.Timeouts)
+        End Using
+    End Sub
+
+    <Theory>
+    <InlineData("native", cssAC.eProtocol.NATIVE)>
+    <InlineData("modbus", cssAC.eProtocol.MODBUS)>
+    Public Sub ASpoiledReplyIsAskedForOnceMore(ByVal StandIn As String, ByVal Protocol As cssAC.eProtocol)
+        Using Panel As New PanelStandIn(StandIn), L As New Link(Panel, Protocol)
+            Panel.Send("noise 1")
+            L.Run(Sub() L.AC.CMD_05(1))
+            Threading.Thread.Sleep(500)
+            ' Reported once and asked for again once: no second send racing the retry.
+            Assert.Equal(1, L.Errors.Count)
+            Assert.Contains("Invalid checksum", L.Errors.First())
+            Assert.Equal(0, L.Timeouts)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub QueuedStepsRunOneWriteAtATimeOnTheirOwnCopy()
+        Using Panel As New PanelStandIn("native")
+            Dim CI As New cssCI
+            Dim Sent As New ConcurrentQueue(Of Double), Failures As New ConcurrentQueue(Of String)
+            AddHandler CI.OnWrite, Sub(Port, Buffer, Time) Sent.Enqueue(Time)
+            AddHandler CI.OnException, Sub(Port, Ex) Failures.Enqueue(Ex.Message)
+            CI.Open(Panel.PortName, 9600, 8, Parity.None, StopBits.One)
+            ' A second Write waits for the first run's delay.
+            CI.FunctionAdd(ifcCI.eFunction.WRITE, ifcCI.ePin.NONE, ifcCI.eState.NONE, 100)
+            CI.FunctionAdd(ifcCI.eFunction.DELAY, ifcCI.ePin.NONE, ifcCI.eState.NONE, 300)
+            CI.Write({1}, 1)
+            CI.Write({2}, 1)
+            Assert.True(WaitUntil(Function() Sent.Count = 2, 5))
+            Assert.True(Sent.ToArray()(1) - Sent.ToArray()(0) >= 0.29, String.Join(" ", Sent))
+            ' A clear during a run's delay leaves that run whole.
+            Threading.Thread.Sleep(400)
+            CI.FunctionClear()
+            CI.FunctionAdd(ifcCI.eFunction.DELAY, ifcCI.ePin.NONE, ifcCI.eState.NONE, 300)
+            CI.FunctionAdd(ifcCI.eFunction.WRITE, ifcCI.ePin.NONE, ifcCI.eState.NONE, 100)
+            CI.Write({3}, 1)
+            Threading.Thread.Sleep(100)
+            CI.FunctionClear()
+            Assert.True(WaitUntil(Function() Sent.Count = 3, 5), String.Join("|", Failures))
+            ' Disposed during a run: the run ends without taking the process down.
+            CI.FunctionAdd(ifcCI.eFunction.DELAY, ifcCI.ePin.NONE, ifcCI.eState.NONE, 300)
+            CI.FunctionAdd(ifcCI.eFunction.WRITE, ifcCI.ePin.NONE, ifcCI.eState.NONE, 100)
+            CI.Write({4}, 1)
+            CI.Dispose()
+            Threading.Thread.Sleep(600)
+            Assert.Empty(Failures)
         End Using
     End Sub
 
@@ -157,6 +211,8 @@ Public Class LinkTests
                 Panel.Send("raise 1 12")
                 Assert.True(WaitUntil(Function() M.Saw("logical 1 12 1"), 20), String.Join(";", M.Log))
 
+                ' A panel that was never added is refused, and the others' commands still go.
+                Assert.Contains("Invalid address", Assert.ThrowsAny(Of Exception)(Sub() M.ACM.SendCommand(9, cssACM.eCommand.AcknowledgeAlarm)).Message)
                 M.ACM.SendCommand(1, cssACM.eCommand.AcknowledgeAlarm)
                 Assert.True(WaitUntil(Function() Panel.State(1).Contains("""acknowledged"": [12]")))
                 Panel.Send("clear 1 12")

@@ -44,7 +44,7 @@ Public Class LoginTests
     Public Sub AUserWhoseNameDiffersFromTheLoginGetsTheMenusOfItsLevel()
         Execute(Database, "INSERT INTO T003_NIVEIS_DE_ACESSO VALUES (2, 'Operador')")
         Execute(Database, "INSERT INTO T004_PRIVILEGIOS_DE_ACESSO SELECT T001_I_CODIGO, 2, T001_S_NOME NOT IN ('frmRELOGIO', 'frmAMC'), 1, 1, 1, 1 FROM T001_FORMULARIOS")
-        Execute(Database, "INSERT INTO T005_USUARIOS VALUES (3, 2, 'Operador Um', 'oper', 'op123')")
+        Execute(Database, "INSERT INTO T005_USUARIOS VALUES (3, 2, 'Operador Um', 'oper', '4oVFf0GcaxOHDsfD2PF3cQ==:AJA3UJfY72T5p7l5cw15SxrxDVSj7qGTxliZ7OG94Ck=')")
         UI(Sub()
             ShowLogin()
             Box("TextBox1").Text = "oper"
@@ -88,7 +88,12 @@ Public Class LoginTests
                 Assert.True(WaitUntil(Function() D.Messages.Count > 1))
                 Assert.Contains("Senha alterada", D.Messages(1))
             End Using
-            Assert.Equal("new1", Query(Database, "SELECT T005_S_SENHA FROM T005_USUARIOS WHERE T005_S_LOGIN = 'Admin'").Rows(0)(0))
+            ' Kept salted and hashed, and the new password logs in.
+            Dim Stored As String = Query(Database, "SELECT T005_S_SENHA FROM T005_USUARIOS WHERE T005_S_LOGIN = 'Admin'").Rows(0)(0)
+            Assert.DoesNotContain("new1", Stored)
+            Assert.Matches("^[A-Za-z0-9+/=]{24}:[A-Za-z0-9+/=]{44}$", Stored)
+            Press(Box("TextBox2"), ChrW(13))
+            Assert.True(WaitUntil(Function() OpenForm("frmMain") IsNot Nothing AndAlso OpenForm("frmMain").Visible))
            End Sub)
     End Sub
 

@@ -59,6 +59,27 @@ Public Class MainTests
     End Sub
 
     <Fact>
+    Public Sub RedrawingTheViewsReleasesWhatTheyDrewBefore()
+        UI(Sub()
+            Dim Main As frmMain = Open()
+            Dim Tiles As Panel = Field(Of Panel)(Main, "Panel1")
+            Dim Supervisory As Object = Field(Of Object)(Main, "Supervisory")
+            Supervisory.StartSupervisingAnnouncer(1, "AN01", "Anunciador 01")
+            Supervisory.UpdateAnnouncersView(Tiles)
+            Dim Tile As Control = Tiles.Controls(0)
+            Dim Buzzer As PictureBox = Tile.Controls.OfType(Of PictureBox)().First()
+            Dim Image As Image = Buzzer.Image
+            Supervisory.UpdateAnnouncersView(Tiles)
+            Assert.NotSame(Image, Buzzer.Image)
+            Assert.ThrowsAny(Of ArgumentException)(Function() Image.Width)
+            ' Drawn again, as a resize does.
+            Supervisory.CreateAnnouncersView(Tiles)
+            Assert.True(Tile.IsDisposed)
+            Assert.Equal(32, Tiles.Controls.Count)
+           End Sub)
+    End Sub
+
+    <Fact>
     Public Sub HistoryFiltersByDateAnnouncerAndAlarm()
         UI(Sub()
                Execute(Database, "INSERT INTO T010_HISTORICO VALUES (1, 1, 1, 2, '2026-01-02 03:04:05', '2026-01-02 03:05:00', NULL, NULL, 0)")

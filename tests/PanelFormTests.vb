@@ -92,6 +92,14 @@ Public Class PanelFormTests
                    Click(Sequence, "ToolStripButton1")
                    Assert.True(WaitUntil(Function() D.Messages.Count = 3))
                    Assert.Equal(9, FindControl(Of ComboBox)(Sequence, "ComboBox4").SelectedIndex)
+
+                   ' Boards that go unanswered fail the read, even when the last ones answer.
+                   Panel.Send("off 1")
+                   Click(Sequence, "ToolStripButton1")
+                   Pump(1.5)
+                   Panel.Send("on 1")
+                   Assert.True(WaitUntil(Function() D.Messages.Count = 4, 15))
+                   Assert.Contains("Falha na leitura", D.Messages(3))
                End Using
            End Sub)
     End Sub

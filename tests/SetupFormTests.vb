@@ -13,6 +13,8 @@ Public Class SetupFormTests
 
     <Fact>
     Public Sub AlarmsAreAddedWithTheNextNumberAndDeletedAfterConfirmation()
+        Execute(Database, "INSERT INTO T007_ANUNCIADORES VALUES (2, 1, 'Bombas', 'BB', 'Casa de bombas', 1)")
+        Execute(Database, "INSERT INTO T008_ALARMES VALUES (2, 1, 1, 1, 'Nível baixo', 'NB', 'Nível baixo')")
         UI(Sub()
                Using D As New Dialogs(DialogResult.Yes)
                    Dim Alarms As New frmALARMES
@@ -31,6 +33,14 @@ Public Class SetupFormTests
                    Click(Alarms, "tsbDelete")
                    Assert.Contains("remover", D.Messages.Last())
                    Assert.Equal(0, Query(Database, "SELECT * FROM T008_ALARMES WHERE T007_I_CODIGO = 1 AND T008_I_CODIGO = 97").Rows.Count)
+
+                   ' Announcer 1 of interface 2 numbers its alarms on its own.
+                   Field(Of BindingSource)(Alarms, "bsMaster").Position = 2
+                   Click(Alarms, "tsbAdd")
+                   Assert.Equal(2L, CLng(Detail.Current("T008_I_CODIGO")))
+                   FindControl(Of TextBox)(Alarms, "TextBox3").Text = "Nível alto"
+                   Click(Alarms, "tsbSave")
+                   Assert.Equal("Nível alto", Query(Database, "SELECT * FROM T008_ALARMES WHERE T006_I_CODIGO = 2 AND T007_I_CODIGO = 1 AND T008_I_CODIGO = 2").Rows(0)("T008_S_NOME"))
                End Using
            End Sub)
     End Sub

@@ -90,10 +90,10 @@ Public Class cssACM
     ''' </summary>
     Private Wakeup As Boolean = True
     ''' <summary>
-    ''' Set while Commands is resized or its head is read. Code that touches Commands spins
-    ''' until it is False and then sets it.
+    ''' Held while Commands is resized or its head is read. Code that touches Commands takes it
+    ''' with SyncLock.
     ''' </summary>
-    Private Wait As Boolean = False
+    Private ReadOnly Wait As New Object
 #End Region
 #Region "Watchdog Timer"
     Private WithEvents WakeupTimer As New Timers.Timer
@@ -402,7 +402,7 @@ Public Class cssACM
                             RaiseEvent OnAlarmOutputStateChange(Me.Announcers(Count).Address, CByte(Index1 + 1), ePower.Off)
                         Next
                         For Index1 = 0 To 11
-                            Me.Announcers(Announcers.Length - 1).InputState(Index1) = 255
+                            Me.Announcers(Count).InputState(Index1) = 255
                         Next
                         For Index1 = 0 To 95
                             RaiseEvent OnAlarmInputStateChange(Me.Announcers(Count).Address, CByte(Index1 + 1), ePower.Off)
@@ -486,7 +486,7 @@ Public Class cssACM
                         RaiseEvent OnAlarmOutputStateChange(Me.Announcers(Count).Address, CByte(Index1 + 1), ePower.Off)
                     Next
                     For Index1 = 0 To 11
-                        Me.Announcers(Announcers.Length - 1).InputState(Index1) = 255
+                        Me.Announcers(Count).InputState(Index1) = 255
                     Next
                     For Index1 = 0 To 95
                         RaiseEvent OnAlarmInputStateChange(Me.Announcers(Count).Address, CByte(Index1 + 1), ePower.Off)
@@ -621,11 +621,15 @@ Public Class cssACM
             'Increment Event Address
             '-----------------------
             If Announcer.EventAddress < 1999 Then
-                ' Moves on to the next entry. After 1999 the address returns to 0, so a walk
-                ' covers at most 2000 entries.
+                ' Moves on to the next entry. After 1999 the walk ends as at a known entry, so
+                ' it covers at most 2000 entries.
                 Announcer.EventAddress += CType(1US, UInt16)
             Else
+                For Index2 As Integer = 0 To 15
+                    Announcer.PreviousEvent(Index2) = Announcer.CurrentEvent(Index2)
+                Next
                 Announcer.EventAddress = Nothing
+                Announcer.State = CByte(Announcer.State + 1)
             End If
         End If
     End Sub
@@ -669,31 +673,30 @@ Public Class cssACM
         Next
         ' Waits for SendCommand or AddAnnouncer to finish with Commands before the head of the
         ' queue is read.
-        Do While Wait : Loop
         'If not another request then check if was sent to acknowledge Buzzer
         '----------------------------------------------------------
-        Wait = True
-        If Not Commands Is Nothing Then
-            If Commands.Length > 0 Then
-                ' A queued command overrides every other next state. It stays at the head of
-                ' the queue until its response arrives in ProcessCommandResponse.
-                Select Case Commands(0)
-                    Case eCommand.ActivateLedTest
-                        Announcer.State = 21
-                    Case eCommand.ActivateInputTest
-                        Announcer.State = 22
-                    Case eCommand.DeactivateTests
-                        Announcer.State = 23
-                    Case eCommand.AcknowledgeAlarm
-                        Announcer.State = 24
-                    Case eCommand.RearmAlarm
-                        Announcer.State = 25
-                    Case eCommand.AcknowledgeBuzzer
-                        Announcer.State = 26
-                End Select
+        SyncLock Wait
+            If Not Commands Is Nothing Then
+                If Commands.Length > 0 Then
+                    ' A queued command overrides every other next state. It stays at the head of
+                    ' the queue until its response arrives in ProcessCommandResponse.
+                    Select Case Commands(0)
+                        Case eCommand.ActivateLedTest
+                            Announcer.State = 21
+                        Case eCommand.ActivateInputTest
+                            Announcer.State = 22
+                        Case eCommand.DeactivateTests
+                            Announcer.State = 23
+                        Case eCommand.AcknowledgeAlarm
+                            Announcer.State = 24
+                        Case eCommand.RearmAlarm
+                            Announcer.State = 25
+                        Case eCommand.AcknowledgeBuzzer
+                            Announcer.State = 26
+                    End Select
+                End If
             End If
-        End If
-        Wait = False
+        End SyncLock
     End Sub
     ''' <summary>
     ''' States 4 to 15 handle the response for boards 0 to 11. Each board returns 8 bytes, one
@@ -864,16 +867,15 @@ Public Class cssACM
     ''' the queue.
     ''' </summary>
     Private Sub ProcessCommandResponse(ByRef Announcer As sAnnouncer, ByRef Commands() As eCommand)
-        Do While Wait : Loop
-        Wait = True
-        ' Shifts the remaining commands left by one. With a single command the loop does
-        ' nothing.
-        For Index1 As Integer = 0 To Commands.Length - 2
-            Commands(Index1) = Commands(Index1 + 1)   'Shift to left the others Announcer Commands
-        Next
-        ' With one element this bound is -1, which leaves an empty array rather than Nothing.
-        ReDim Preserve Commands(Commands.Length - 2) 'Remove last element from Announcer Commands
-        Wait = False
+        SyncLock Wait
+            ' Shifts the remaining commands left by one. With a single command the loop does
+            ' nothing.
+            For Index1 As Integer = 0 To Commands.Length - 2
+                Commands(Index1) = Commands(Index1 + 1)   'Shift to left the others Announcer Commands
+            Next
+            ' With one element this bound is -1, which leaves an empty array rather than Nothing.
+            ReDim Preserve Commands(Commands.Length - 2) 'Remove last element from Announcer Commands
+        End SyncLock
         'Set Next Request State
         '----------------------
         Announcer.State = 3
@@ -1128,14 +1130,13 @@ Public Class cssACM
             ReDim Preserve Announcers(Announcers.Length)
         End If
         ' Holds Wait only while Commands is resized.
-        Do While Wait : Loop
-        Wait = True
-        If Commands Is Nothing Then
-            ReDim Commands(0)
-        Else
-            ReDim Preserve Commands(Commands.Length)
-        End If
-        Wait = False
+        SyncLock Wait
+            If Commands Is Nothing Then
+                ReDim Commands(0)
+            Else
+                ReDim Preserve Commands(Commands.Length)
+            End If
+        End SyncLock
         Announcers(Announcers.Length - 1).Address = Address
         Announcers(Announcers.Length - 1).State = Nothing
         Announcers(Announcers.Length - 1).EventAddress = Nothing
@@ -1300,21 +1301,21 @@ Public Class cssACM
         '----------------------------------------------
         Dim Index As Integer
         ' An address that was never added leaves Index equal to Announcers.Length, one past
-        ' the last queue.
+        ' the last queue, and is refused.
         For Index = 0 To Announcers.Length - 1
             If Announcers(Index).Address = Address Then Exit For
         Next
-        Do While Wait : Loop
-        Wait = True
-        ' A queue is Nothing before the first command and empty after its last command was
-        ' answered. Both cases are handled here.
-        If Commands(Index) Is Nothing Then
-            ReDim Commands(Index)(0)
-        Else
-            ReDim Preserve Commands(Index)(Commands(Index).Length)
-        End If
-        Commands(Index)(Commands(Index).Length - 1) = Command
-        Wait = False
+        If Index = Announcers.Length Then Throw New Exception("Class cssACM: Sub SendCommand" & vbCrLf & "Invalid address.")
+        SyncLock Wait
+            ' A queue is Nothing before the first command and empty after its last command was
+            ' answered. Both cases are handled here.
+            If Commands(Index) Is Nothing Then
+                ReDim Commands(Index)(0)
+            Else
+                ReDim Preserve Commands(Index)(Commands(Index).Length)
+            End If
+            Commands(Index)(Commands(Index).Length - 1) = Command
+        End SyncLock
     End Sub
 #End Region
 End Class

@@ -84,14 +84,16 @@ Public Class cssAMP
             If Buffer(0) <> WriteQueue(1)(0) Or Buffer(1) <> WriteQueue(1)(1) Then
 
                 ' Counts as a failed attempt: CI_OnException decrements RetryCount or drops the
-                ' request.
+                ' request, and sends what comes next itself.
                 CI_OnException(Port, New Exception("Class cssAMP: Sub CI_OnRead" & vbCrLf & "Invalid response."))
+                Exit Sub
 
             ElseIf Buffer(Buffer.Length - 2) <> CheckSumLow(Buffer, Buffer.Length - 2) Or Buffer(Buffer.Length - 1) <> CheckSumHigh(Buffer, Buffer.Length - 2) Then
 
                 ' The CRC covers every byte but the last two, which carry it low byte first. A
                 ' reply over 257 bytes overflows the Byte count and lands in the catch.
                 CI_OnException(Port, New Exception("Class cssAMP: Sub CI_OnRead" & vbCrLf & "Invalid checksum."))
+                Exit Sub
 
             Else
 
@@ -629,7 +631,8 @@ End Sub
             Buffer(Registers_Value.Length * 2 + 8) = CheckSumHigh(Buffer, Registers_Value.Length * 2 + 7)
 
             WriteQueue.Add(Buffer)
-            ReadQueue.Add(Registers_Value.Length * 2 + 9)
+            ' The reply echoes address, function, start and quantity: 8 bytes with its CRC.
+            ReadQueue.Add(8)
 
             If WriteQueue.Count = 1 Then
 

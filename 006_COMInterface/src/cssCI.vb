@@ -34,6 +34,11 @@ Public Class cssCI : Implements ifcCI : Implements IDisposable
     ''' </summary>
     Private ReadLength As UInt32 = 0
     Private Functions As New Collection
+    ''' <summary>
+    ''' Held by the thread that runs the queued steps, so the runs of several Write calls follow
+    ''' one another.
+    ''' </summary>
+    Private ReadOnly WriteLock As New Object
 
     Public ReadOnly Property PortName()
         Get
@@ -132,31 +137,46 @@ Public Class cssCI : Implements ifcCI : Implements IDisposable
     ''' This runs on its own thread, so exceptions cannot reach the Write caller and are
     ''' reported only through OnException.
     ''' </summary>
-    Private Sub WriteThread()
+    Private Sub WriteThread(ByVal Buffer As Object)
         Try
-            ExecuteFunctions()
+            SyncLock WriteLock
+                WriteBuffer = Buffer
+                ExecuteFunctions()
+            End SyncLock
         Catch ex As Exception
-            RaiseEvent OnException(SerialPort.PortName, New Exception("Class cssCI: Sub WriteThread" & Chr(13) & Chr(10) & ex.Message))
+            Try
+                RaiseEvent OnException(SerialPort.PortName, New Exception("Class cssCI: Sub WriteThread" & Chr(13) & Chr(10) & ex.Message))
+            Catch
+                ' Disposed while the steps ran: the port is gone and nobody waits for the report.
+            End Try
         End Try
     End Sub
 
     Private Sub ExecuteFunctions()
         Dim i As Integer
+        Dim Steps As New Collection
         Try
-            ' Functions is a 1-based VB Collection. The first step that throws ends the loop,
+            ' The run walks a copy of the steps, so FunctionAdd and FunctionClear may change
+            ' the queue meanwhile.
+            SyncLock Functions
+                For Each [Step] As Collection In Functions
+                    Steps.Add([Step])
+                Next
+            End SyncLock
+            ' Steps is a 1-based VB Collection. The first step that throws ends the loop,
             ' and the remaining steps do not run.
-            For i = 1 To Functions.Count
-                Select Case Functions.Item(i).Item("Function")
+            For i = 1 To Steps.Count
+                Select Case Steps.Item(i).Item("Function")
                     Case eFunction.WRITE
-                        ' Every WRITE step sends the same bytes, taken from the most recent
-                        ' Write call.
-                        ExecuteFunctionWRITE(Functions.Item(i).Item("Timeout"))
+                        ' Every WRITE step sends the same bytes, taken from the Write call
+                        ' that started this run.
+                        ExecuteFunctionWRITE(Steps.Item(i).Item("Timeout"))
                     Case eFunction.SET
-                        ExecuteFunctionSET(Functions.Item(i).Item("Pin"), Functions.Item(i).Item("State"))
+                        ExecuteFunctionSET(Steps.Item(i).Item("Pin"), Steps.Item(i).Item("State"))
                     Case eFunction.GET
-                        ExecuteFunctionGET(Functions.Item(i).Item("Pin"), Functions.Item(i).Item("State"), Functions.Item(i).Item("Timeout"))
+                        ExecuteFunctionGET(Steps.Item(i).Item("Pin"), Steps.Item(i).Item("State"), Steps.Item(i).Item("Timeout"))
                     Case eFunction.DELAY
-                        ExecuteFunctionDELAY(Functions.Item(i).Item("Timeout"))
+                        ExecuteFunctionDELAY(Steps.Item(i).Item("Timeout"))
                 End Select
             Next
         Catch ex As Exception
@@ -168,10 +188,11 @@ Public Class cssCI : Implements ifcCI : Implements IDisposable
         Dim TimeoutTick As Object
         Try
             SerialPort.Write(WriteBuffer, 0, WriteBuffer.Length)
-            ' Timeout is in milliseconds and Timer is in seconds, e.g. 2500 gives a deadline
-            ' 2.5 s ahead. The loop busy-waits until the output buffer drains.
-            TimeoutTick = Timer + Timeout / 1000
-            Do Until SerialPort.BytesToWrite = 0 Or TimeoutTick < Timer
+            ' Timeout is in milliseconds, e.g. 2500 gives a deadline 2.5 s ahead; the deadline is
+            ' a date and time, so it holds across midnight. The loop busy-waits until the output
+            ' buffer drains.
+            TimeoutTick = Date.UtcNow.AddMilliseconds(Timeout)
+            Do Until SerialPort.BytesToWrite = 0 Or TimeoutTick < Date.UtcNow
             Loop
             If SerialPort.BytesToWrite <> 0 Then Throw New Exception("WRITE function timeout.")
             RaiseEvent OnWrite(SerialPort.PortName, WriteBuffer, Timer)
@@ -211,20 +232,20 @@ Public Class cssCI : Implements ifcCI : Implements IDisposable
                 Case ePin.RTS : Throw New Exception("RTS is an output pin.")
                 Case ePin.DTR : Throw New Exception("DTR is an output pin.")
                 Case ePin.DCD
-                    TimeoutTick = Timer + Timeout / 1000
-                    Do Until SerialPort.CDHolding = (State = eState.HIGH) Or TimeoutTick < Timer
+                    TimeoutTick = Date.UtcNow.AddMilliseconds(Timeout)
+                    Do Until SerialPort.CDHolding = (State = eState.HIGH) Or TimeoutTick < Date.UtcNow
                     Loop
                     ' Only the state after the wait is checked, so a pin that reaches the
                     ' target just after the deadline still counts as success.
                     If SerialPort.CDHolding = (State = eState.LOW) Then Throw New Exception("GET(DCD) function timeout.")
                 Case ePin.CTS
-                    TimeoutTick = Timer + Timeout / 1000
-                    Do Until SerialPort.CtsHolding = (State = eState.HIGH) Or TimeoutTick < Timer
+                    TimeoutTick = Date.UtcNow.AddMilliseconds(Timeout)
+                    Do Until SerialPort.CtsHolding = (State = eState.HIGH) Or TimeoutTick < Date.UtcNow
                     Loop
                     If SerialPort.CtsHolding = (State = eState.LOW) Then Throw New Exception("GET(CTS) function timeout.")
                 Case ePin.DSR
-                    TimeoutTick = Timer + Timeout / 1000
-                    Do Until SerialPort.DsrHolding = (State = eState.HIGH) Or TimeoutTick < Timer
+                    TimeoutTick = Date.UtcNow.AddMilliseconds(Timeout)
+                    Do Until SerialPort.DsrHolding = (State = eState.HIGH) Or TimeoutTick < Date.UtcNow
                     Loop
                     If SerialPort.DsrHolding = (State = eState.LOW) Then Throw New Exception("DSR reading timeout.")
                 Case Else
@@ -240,8 +261,8 @@ Public Class cssCI : Implements ifcCI : Implements IDisposable
     Private Sub ExecuteFunctionDELAY(ByVal Timeout As UInt32)
         Dim TimeoutTick As Object
         Try
-            TimeoutTick = Timer + Timeout / 1000
-            Do Until TimeoutTick < Timer
+            TimeoutTick = Date.UtcNow.AddMilliseconds(Timeout)
+            Do Until TimeoutTick < Date.UtcNow
             Loop
         Catch ex As Exception
             Throw New Exception("Class cssCI: Sub ExecuteFunctionDELAY" & Chr(13) & Chr(10) & ex.Message)
@@ -322,7 +343,9 @@ Public Class cssCI : Implements ifcCI : Implements IDisposable
             ADUFunction.Add(Pin, "Pin")
             ADUFunction.Add(State, "State")
             ADUFunction.Add(Timeout, "Timeout")
-            Functions.Add(ADUFunction)
+            SyncLock Functions
+                Functions.Add(ADUFunction)
+            End SyncLock
         Catch ex As Exception
             Throw New Exception("Class cssCI: Sub FunctionAdd" & Chr(13) & Chr(10) & ex.Message)
         End Try
@@ -330,7 +353,9 @@ Public Class cssCI : Implements ifcCI : Implements IDisposable
 
     Public Sub FunctionClear() Implements ifcCI.FunctionClear
         Try
-            Functions.Clear()
+            SyncLock Functions
+                Functions.Clear()
+            End SyncLock
         Catch ex As Exception
             Throw New Exception("Class cssCI: Sub FunctionClear" & Chr(13) & Chr(10) & ex.Message)
         End Try
@@ -368,15 +393,16 @@ Public Class cssCI : Implements ifcCI : Implements IDisposable
             ' A private copy is made, so later changes to the caller's array do not alter what
             ' is sent. If Count is larger than Buffer, the copy throws. A Count of 0 gives an
             ' empty buffer.
-            ReDim WriteBuffer(Count - 1)
+            Dim Copy(Count - 1) As Byte
             For i = 0 To Count - 1
-                WriteBuffer(i) = Buffer(i)
+                Copy(i) = Buffer(i)
             Next
             ' A new thread starts on every call, and Write returns before any data is sent.
-            ' The queued steps run again on each Write until FunctionClear is called.
+            ' The queued steps run again on each Write until FunctionClear is called; a run
+            ' waits for the one before it to end.
             WriteThread = New Thread(AddressOf Me.WriteThread)
             WriteThread.Priority = ThreadPriority.Highest
-            WriteThread.Start()
+            WriteThread.Start(Copy)
         Catch ex As Exception
             Throw New Exception("Class cssCI: Sub Write" & Chr(13) & Chr(10) & ex.Message)
         End Try

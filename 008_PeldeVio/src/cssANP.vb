@@ -90,15 +90,18 @@ Public Class cssANP
 			'Check Response
 			If (Buffer(0) <> WriteQueue(1)(0) Or Buffer(1) <> WriteQueue(1)(1) Or Buffer(2) <> WriteQueue(1)(2)) Then
 				
+				' CI_OnException retries or drops the request and sends what comes next itself.
 				CI_OnException(Port, _
 				 New System.Exception("Class cssANP: Sub CI_OnRead" + vbCrLf + _
 				 "Invalid response."))
+				Exit Sub
 				
 			ElseIf Buffer(Buffer.Length - 1) <> ResponseCheckSum Then
 				
 				CI_OnException(Port, _
 				 New System.Exception("Class cssANP: Sub CI_OnRead" + vbCrLf + _
 				 "Invalid checksum."))
+				Exit Sub
 				
 			Else
 				

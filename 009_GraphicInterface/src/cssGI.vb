@@ -112,15 +112,15 @@ Public Class cssGI
 
                         Case cssAlarm.eLedState.T500
 
-                            ' For T500 events fire only at step 0 (off) and step 4 (on). The LED
-                            ' stays off for steps 0 to 3 (about 400 ms) and on for steps 4 to 9
-                            ' (about 600 ms).
+                            ' For T500 events fire only at step 0 (off) and step 5 (on). The LED
+                            ' stays off for steps 0 to 4 (about 500 ms) and on for steps 5 to 9
+                            ' (about 500 ms).
                             Select Case LedTimerState
 
                                 Case 0
                                     RaiseEvent OnLedStateChange(Announcer, Alarm, False)
 
-                                Case 4
+                                Case 5
                                     RaiseEvent OnLedStateChange(Announcer, Alarm, True)
 
                             End Select
@@ -422,6 +422,16 @@ Public Class cssGI
         Private AlarmsToolTip As New ToolTip
         Private AlarmsESToolTip As New ToolTip
 
+        ''' <summary>
+        ''' Shows the image file in the picture box and releases the bitmap, and its file, that it
+        ''' showed before.
+        ''' </summary>
+        Private Sub SetImage(ByVal Picture As PictureBox, ByVal FileName As String)
+            Dim Previous As Image = Picture.Image
+            Picture.Image = New Bitmap(FileName)
+            If Previous IsNot Nothing Then Previous.Dispose()
+        End Sub
+
         ' used to menage general literals
         Private BuzzerToolTip As String = "BuzzerToolTip"
         Private AnnouncerToolTip As String = "AnnouncerToolTip"
@@ -531,9 +541,11 @@ Public Class cssGI
             ' window gives (845 - 45) \ 8 = 100 px wide and (425 - 25) \ 4 = 100 px high.
             PanelWidth = (Window.Size.Width - 9 * PanelHSpace) \ 8
             PanelHeight = (Window.Size.Height - 5 * PanelVSpace) \ 4
-            ' Removes every control already in the window, including panels from another view.
+            ' Removes and releases every control already in the window, including panels from
+            ' another view.
             ' Each window therefore holds one view at a time, and Create must run again before its
             ' Update if another view was drawn there.
+            For Index As Integer = Window.Controls.Count - 1 To 0 Step -1 : Window.Controls(Index).Dispose() : Next
             Window.Controls.Clear()
 
             ReDim AnnouncersPanels(31)
@@ -678,9 +690,9 @@ Public Class cssGI
                     If Announcers.Items(AnnouncerIndex - 1).BuzzerState = cssAnnouncer.eBuzzerState.Off Then
                         ' The path is relative to the process's current directory, and a missing
                         ' file throws. Any other BuzzerState leaves the previous image.
-                        AnnouncerBuzzer.Image = New Bitmap("BUZZER_OFF.PNG")
+                        SetImage(AnnouncerBuzzer, "BUZZER_OFF.PNG")
                     ElseIf Announcers.Items(AnnouncerIndex - 1).BuzzerState = cssAnnouncer.eBuzzerState.On Then
-                        AnnouncerBuzzer.Image = New Bitmap("BUZZER_ON.PNG")
+                        SetImage(AnnouncerBuzzer, "BUZZER_ON.PNG")
                     End If
 
                     ' set announcer description
@@ -722,6 +734,7 @@ Public Class cssGI
             ' 12x8
             PanelWidth = (Window.Size.Width - 13 * PanelHSpace) \ 12
             PanelHeight = (Window.Size.Height - 9 * PanelVSpace) \ 8
+            For Index As Integer = Window.Controls.Count - 1 To 0 Step -1 : Window.Controls(Index).Dispose() : Next
             Window.Controls.Clear()
 
             ReDim AlarmsPanels(95)
@@ -835,9 +848,9 @@ Public Class cssGI
                     If Announcers.Items(Announcer - 1).Alarms.Items(AlarmIndex - 1).LedState = cssAlarm.eLedState.Off Then
                         ' Only the steady states are drawn here. For T500 and T100 the image stays
                         ' as it is until the blink events call UpdateAlarmLedView.
-                        AlarmLed.Image = New Bitmap("LED_OFF.PNG")
+                        SetImage(AlarmLed, "LED_OFF.PNG")
                     ElseIf Announcers.Items(Announcer - 1).Alarms.Items(AlarmIndex - 1).LedState = cssAlarm.eLedState.On Then
-                        AlarmLed.Image = New Bitmap("LED_ON.PNG")
+                        SetImage(AlarmLed, "LED_ON.PNG")
                     End If
 
                     ' set alarm description
@@ -870,17 +883,17 @@ Public Class cssGI
             If Announcers.Items(Announcer - 1).Alarms.Items(Alarm - 1).LedState = cssAlarm.eLedState.T500 Then
 
                 If LedOn = False Then
-                    AlarmLed.Image = New Bitmap("LED_OFF.PNG")
+                    SetImage(AlarmLed, "LED_OFF.PNG")
                 Else
-                    AlarmLed.Image = New Bitmap("LED_ON.PNG")
+                    SetImage(AlarmLed, "LED_ON.PNG")
                 End If
 
             ElseIf Announcers.Items(Announcer - 1).Alarms.Items(Alarm - 1).LedState = cssAlarm.eLedState.T100 Then
 
                 If LedOn = False Then
-                    AlarmLed.Image = New Bitmap("LED_OFF.PNG")
+                    SetImage(AlarmLed, "LED_OFF.PNG")
                 Else
-                    AlarmLed.Image = New Bitmap("LED_ON.PNG")
+                    SetImage(AlarmLed, "LED_ON.PNG")
                 End If
 
             End If
@@ -907,6 +920,7 @@ Public Class cssGI
             ' 12x8
             PanelWidth = (Window.Size.Width - 13 * PanelHSpace) \ 12
             PanelHeight = (Window.Size.Height - 9 * PanelVSpace) \ 8
+            For Index As Integer = Window.Controls.Count - 1 To 0 Step -1 : Window.Controls(Index).Dispose() : Next
             Window.Controls.Clear()
 
             ReDim AlarmsESPanels(95)
@@ -1015,22 +1029,22 @@ Public Class cssGI
 
                         ' The image is chosen from the four combinations of InputType and
                         ' InputState.
-                        AlarmInput.Image = New Bitmap("NO_OFF.PNG")
+                        SetImage(AlarmInput, "NO_OFF.PNG")
 
                     ElseIf Announcers.Items(Announcer - 1).Alarms.Items(AlarmIndex - 1).InputType = cssAlarm.ePolarity.NO And _
                     Announcers.Items(Announcer - 1).Alarms.Items(AlarmIndex - 1).InputState = cssAlarm.eInputState.On Then
 
-                        AlarmInput.Image = New Bitmap("NO_ON.PNG")
+                        SetImage(AlarmInput, "NO_ON.PNG")
 
                     ElseIf Announcers.Items(Announcer - 1).Alarms.Items(AlarmIndex - 1).InputType = cssAlarm.ePolarity.NC And _
                     Announcers.Items(Announcer - 1).Alarms.Items(AlarmIndex - 1).InputState = cssAlarm.eInputState.Off Then
 
-                        AlarmInput.Image = New Bitmap("NC_OFF.PNG")
+                        SetImage(AlarmInput, "NC_OFF.PNG")
 
                     ElseIf Announcers.Items(Announcer - 1).Alarms.Items(AlarmIndex - 1).InputType = cssAlarm.ePolarity.NC And _
                     Announcers.Items(Announcer - 1).Alarms.Items(AlarmIndex - 1).InputState = cssAlarm.eInputState.On Then
 
-                        AlarmInput.Image = New Bitmap("NC_ON.PNG")
+                        SetImage(AlarmInput, "NC_ON.PNG")
 
                     End If
 
@@ -1038,10 +1052,10 @@ Public Class cssGI
                     If Announcers.Items(Announcer - 1).Alarms.Items(AlarmIndex - 1).RelayState = cssAlarm.eRelayState.Off Then
                         ' The relay output always uses the NO_* images, whatever the input
                         ' polarity.
-                        AlarmOutput.Image = New Bitmap("NO_OFF.PNG")
+                        SetImage(AlarmOutput, "NO_OFF.PNG")
 
                     ElseIf Announcers.Items(Announcer - 1).Alarms.Items(AlarmIndex - 1).RelayState = cssAlarm.eRelayState.On Then
-                        AlarmOutput.Image = New Bitmap("NO_ON.PNG")
+                        SetImage(AlarmOutput, "NO_ON.PNG")
 
                     End If
 

@@ -244,7 +244,8 @@ namespace Mask_Engine
         if (string.IsNullOrEmpty(sFormat)) return true;
         if (sText.Length != sFormat.Length) return false;
 
-        // Non-ASCII characters become '?' bytes, so they still fail '#' and '@'.
+        // Non-ASCII characters become '?' bytes, so they still fail '#' and '@'; '?' tests the
+        // character itself.
         byte[] cTestCharAscii = System.Text.Encoding.ASCII.GetBytes(sText);
         byte[] cFormatCharAscii = System.Text.Encoding.ASCII.GetBytes(sFormat);
 
@@ -253,7 +254,7 @@ namespace Mask_Engine
           switch (cFormatCharAscii[iCount])
           {
             case 63: //MASK = ?
-              if (!(cTestCharAscii[iCount] >= 32 & cTestCharAscii[iCount] <= 126))
+              if (!(sText[iCount] >= 32 & sText[iCount] <= 126))
               {
                 return false;
               }

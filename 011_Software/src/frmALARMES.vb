@@ -376,10 +376,12 @@ Public Class frmALARMES
 
         Dim strSQL As String
 
-        ' The next alarm number is counted per annunciator, with the shift type fixed at 1 to
-        ' match the value given to the new row below.
-        strSQL = "SELECT MAX(T008_I_CODIGO) AS MAX FROM T008_ALARMES WHERE T006_I_CODIGO = 1 AND T007_I_CODIGO = @ANUNCIADOR"
-        ' The current annunciator code is converted to text and placed straight into the query.
+        ' The next alarm number is counted per annunciator, on the interface of the selected
+        ' annunciator, the same value given to the new row below.
+        strSQL = "SELECT MAX(T008_I_CODIGO) AS MAX FROM T008_ALARMES WHERE T006_I_CODIGO = @INTERFACE AND T007_I_CODIGO = @ANUNCIADOR"
+        ' The current interface and annunciator codes are integers, converted to text and placed
+        ' straight into the query.
+        strSQL = strSQL.Replace("@INTERFACE", bsMaster.Current.Item("T006_I_CODIGO"))
         strSQL = strSQL.Replace("@ANUNCIADOR", bsMaster.Current.Item("T007_I_CODIGO"))
 
         cdbiMasterDetail.OpenTable("KEY", strSQL, dsMasterDetail)
@@ -387,8 +389,8 @@ Public Class frmALARMES
         ' alarm gets number 1. If MAX is 7, the new alarm gets 8.
         If dsMasterDetail.Tables("KEY").Rows(0).Item("MAX").Equals(DBNull.Value) Then dsMasterDetail.Tables("KEY").Rows(0).Item("MAX") = 0
 
-        'Prepara o tipo de Turno
-        bsDetail.Current.Item("T006_I_CODIGO") = 1
+        'Prepara a interface do anunciador
+        bsDetail.Current.Item("T006_I_CODIGO") = bsMaster.Current.Item("T006_I_CODIGO")
         'Prepara o Anunciador
         bsDetail.Current.Item("T007_I_CODIGO") = bsMaster.Current.Item("T007_I_CODIGO")
         'Prepara o ID, que na verdade é a chave primária

@@ -210,7 +210,7 @@ Public Class frmAMC
                 'Carregar o Script
                 For Functions = 0 To ListBox1.Items.Count - 1
                     ' Lines are parsed and added in the order they appear in ListBox1. A line that
-                    ' fails to parse ends the loop through the catch, with the port already open.
+                    ' fails to parse ends the loop through the catch, which closes the port again.
                     ParseFunction(CType(ListBox1.Items.Item(Functions), String), [Function], Pin, State, Timeout)
                     AC.FunctionAdd([Function], Pin, State, Timeout)
                 Next
@@ -218,6 +218,7 @@ Public Class frmAMC
             End If
 
         Catch ex As Exception
+            AC.Close()
             MsgBox("Class frmAC: Sub ToolStripButton1_Click" & vbNewLine & ex.Message, MsgBoxStyle.Critical, Me.Text)
         End Try
     End Sub

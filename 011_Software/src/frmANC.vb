@@ -194,7 +194,8 @@ Public Class frmANC
                 ' from ListBox1 each time.
                 AC.FunctionClear()
                 ' The controls are disabled only after Open and every FunctionAdd return. An
-                ' exception on the way leaves the form in its disconnected layout.
+                ' exception on the way closes the port and leaves the form in its disconnected
+                ' layout.
                 AC.Open(COMPort, COMBaud, COMData, COMParity, COMStop)
 
                 ' Add Functions
@@ -212,7 +213,7 @@ Public Class frmANC
                 MsgBox(dsMain.Tables("LITERAIS").Rows.Find("ErrorMessage1").Item(Language), vbCritical, Text) ' Port can not be null
             End If
 
-        Catch ex As Exception : MsgBox("Class frmANC: Sub ToolStripButton1_Click" & vbCrLf & ex.Message, vbCritical, Text) : End Try
+        Catch ex As Exception : AC.Close() : MsgBox("Class frmANC: Sub ToolStripButton1_Click" & vbCrLf & ex.Message, vbCritical, Text) : End Try
     End Sub
 
     ' Disconnect

@@ -46,7 +46,9 @@ Public Class frmLogin
             Try
                 MsgBox(ex.Message, MsgBoxStyle.Critical, MessageBoxTitle(1))
             Catch
-                'Impossibilitar erros catastróficos de interface ao tentar carregar usuário.
+                ' With no literals loaded there is no translated title: the error goes out under
+                ' the form's own.
+                MsgBox(ex.Message, MsgBoxStyle.Critical, Me.Text)
             End Try
         End Try
     End Sub
@@ -257,7 +259,7 @@ Public Class frmLogin
             SqlStr = "UPDATE T005_USUARIOS SET T005_S_SENHA = @SENHA WHERE T005_S_LOGIN = @LOGIN"
 
             SqlStr = SqlStr.Replace("@LOGIN", "'" & Replace(TextBox3.Text, "'", "''") & "'")
-            SqlStr = SqlStr.Replace("@SENHA", "'" & Replace(TextBox5.Text, "'", "''") & "'")
+            SqlStr = SqlStr.Replace("@SENHA", "'" & PasswordHash(TextBox5.Text, Nothing) & "'")
 
             Call cdbiMain.QueryConnect(bdbConnection, bdbCommand, bdbTransaction)
             'Atualiza o usuário
@@ -348,19 +350,37 @@ Public Class frmLogin
     Private Function ValidatePassword(ByVal Login As String, ByVal Password As String) As Boolean
         Dim SqlStr As String
 
-        SqlStr = "SELECT COUNT(*) > 0 AS AUTENTICACAO FROM T005_USUARIOS WHERE T005_S_LOGIN = @LOGIN AND " & _
-                            "T005_S_SENHA = @SENHA"
+        ' The password is stored salted and hashed, so the query fetches it and the hash is
+        ' compared here.
+        SqlStr = "SELECT T005_S_SENHA AS AUTENTICACAO FROM T005_USUARIOS WHERE T005_S_LOGIN = @LOGIN"
 
         SqlStr = SqlStr.Replace("@LOGIN", "'" & Replace(Login, "'", "''") & "'")
-        SqlStr = SqlStr.Replace("@SENHA", "'" & Replace(Password, "'", "''") & "'")
 
         If dsMain.Tables.Contains("AUTENTICACAO") Then dsMain.Tables.Remove("AUTENTICACAO")
 
         cdbiMain.OpenTable("AUTENTICACAO", SqlStr, dsMain)
 
-        Dim Result As Boolean = CBool(dsMain.Tables("AUTENTICACAO").Rows(0).Item(0))
+        Dim Rows As DataRowCollection = dsMain.Tables("AUTENTICACAO").Rows
+        Dim Result As Boolean = Rows.Count > 0 AndAlso Not IsDBNull(Rows(0).Item(0)) AndAlso PasswordHash(Password, Rows(0).Item(0)) = Rows(0).Item(0)
 
         Return Result
+    End Function
+    ''' <summary>
+    ''' T005_S_SENHA as stored: the salt and the PBKDF2 hash of the password, both Base64,
+    ''' joined by a colon. Stored gives the salt to check a password against; Nothing draws a
+    ''' new salt.
+    ''' </summary>
+    Private Function PasswordHash(ByVal Password As String, ByVal Stored As String) As String
+        Dim Salt() As Byte
+        If Stored Is Nothing Then
+            Salt = New Byte(15) {}
+            Security.Cryptography.RandomNumberGenerator.Create().GetBytes(Salt)
+        Else
+            Salt = Convert.FromBase64String(Stored.Split(":"c)(0))
+        End If
+        Using Hash As New Security.Cryptography.Rfc2898DeriveBytes(Password, Salt, 10000)
+            Return Convert.ToBase64String(Salt) & ":" & Convert.ToBase64String(Hash.GetBytes(32))
+        End Using
     End Function
     ''' <summary>
     ''' The name (T005_S_NOME) of the user with this login: the main window and every form read

@@ -259,6 +259,7 @@ Partial Public Class frmMain
             INTERFACES.UserName = UserName
             'Select INTERFACES 
             INTERFACES.ShowDialog()
+            INTERFACES.Dispose()
         Catch ex As Exception
             Try
                 MsgBox("Class frmMain: Sub ToolStripMenuItem4_1_Click" & ChrW(13) + ChrW(10) + ex.Message, MsgBoxStyle.Critical, Me.Text)
@@ -282,6 +283,7 @@ Partial Public Class frmMain
             ANUNCIADORES.UserName = UserName
             'Select ANUNCIADORES 
             ANUNCIADORES.ShowDialog()
+            ANUNCIADORES.Dispose()
         Catch ex As Exception
             Try
                 MsgBox("Class frmMain: Sub ToolStripMenuItem4_2_Click" & ChrW(13) + ChrW(10) + ex.Message, MsgBoxStyle.Critical, Me.Text)
@@ -304,6 +306,7 @@ Partial Public Class frmMain
             ALARMES.UserName = UserName
             'Select ALARMES 
             ALARMES.ShowDialog()
+            ALARMES.Dispose()
         Catch ex As Exception
             Try
                 MsgBox("Class frmMain: Sub ToolStripMenuItem4_3_Click" & ChrW(13) + ChrW(10) + ex.Message, MsgBoxStyle.Critical, Me.Text)
@@ -332,6 +335,7 @@ Partial Public Class frmMain
             CONFIGURAÇÕES.ShowDialog()
             'Remove OnCompanyChange Event
             RemoveHandler CONFIGURAÇÕES.OnCompanyChange, AddressOf OnCompanyChangeEvent
+            CONFIGURAÇÕES.Dispose()
         Catch ex As Exception
             Try
                 MsgBox("Class frmMain: Sub ToolStripMenuItem4_4_Click" & ChrW(13) + ChrW(10) + ex.Message, MsgBoxStyle.Critical, Me.Text)
@@ -374,6 +378,7 @@ Partial Public Class frmMain
             RELÓGIO.UserName = UserName
             'Select RELÓGIO 
             RELÓGIO.ShowDialog()
+            RELÓGIO.Dispose()
         Catch ex As Exception
             Try
                 MsgBox("Class frmMain: Sub ToolStripMenuItem5_1_Click" & ChrW(13) + ChrW(10) + ex.Message, MsgBoxStyle.Critical, Me.Text)
@@ -396,6 +401,7 @@ Partial Public Class frmMain
             EXISTÊNCIA.UserName = UserName
             'Select EXISTÊNCIA 
             EXISTÊNCIA.ShowDialog()
+            EXISTÊNCIA.Dispose()
         Catch ex As Exception
             Try
                 MsgBox("Class frmMain: Sub ToolStripMenuItem5_2_Click" & ChrW(13) + ChrW(10) + ex.Message, MsgBoxStyle.Critical, Me.Text)
@@ -418,6 +424,7 @@ Partial Public Class frmMain
             POLARIDADE.UserName = UserName
             'Select POLARIDADE 
             POLARIDADE.ShowDialog()
+            POLARIDADE.Dispose()
         Catch ex As Exception
             Try
                 MsgBox("Class frmMain: Sub ToolStripMenuItem5_3_Click" & ChrW(13) + ChrW(10) + ex.Message, MsgBoxStyle.Critical, Me.Text)
@@ -440,6 +447,7 @@ Partial Public Class frmMain
             SEQUÊNCIA.UserName = UserName
             'Select SEQUÊNCIA 
             SEQUÊNCIA.ShowDialog()
+            SEQUÊNCIA.Dispose()
         Catch ex As Exception
             Try
                 MsgBox("Class frmMain: Sub ToolStripMenuItem5_4_Click" & ChrW(13) + ChrW(10) + ex.Message, MsgBoxStyle.Critical, Me.Text)
@@ -462,6 +470,7 @@ Partial Public Class frmMain
             ANC.UserName = UserName
             'Select ANC 
             ANC.ShowDialog()
+            ANC.Dispose()
         Catch ex As Exception
             Try
                 MsgBox("Class frmMain: Sub ToolStripMenuItem6_1_1_Click" & ChrW(13) + ChrW(10) + ex.Message, MsgBoxStyle.Critical, Me.Text)
@@ -484,6 +493,7 @@ Partial Public Class frmMain
             AMC.UserName = UserName
             'Select AMC 
             AMC.ShowDialog()
+            AMC.Dispose()
         Catch ex As Exception
             Try
                 MsgBox("Class frmMain: Sub ToolStripMenuItem6_1_2_Click" & ChrW(13) + ChrW(10) + ex.Message, MsgBoxStyle.Critical, Me.Text)

@@ -71,6 +71,7 @@ Partial Public Class frmMain
             myfrmSOBRE.Language = Me.Language
             myfrmSOBRE.UserName = Me.UserName
             myfrmSOBRE.ShowDialog()
+            myfrmSOBRE.Dispose()
         Catch exError As System.Exception
             Try
                 MsgBox("Class frmMain: Sub ToolStripMenuItem7_Click" & vbNewLine & exError.Message, MsgBoxStyle.Critical, Me.Text)

@@ -182,18 +182,22 @@ Public Class frmMaster
             If Me.AllowConfirm = False Then
                 Dim AllowDelete As Boolean = True
                 RaiseEvent OnDelete(AllowDelete)
-                ' Update and OnDeleted run whether or not a handler vetoed the removal.
-                If AllowDelete = True Then bsMaster.RemoveCurrent()
-                Me.SetCursor(Cursors.WaitCursor)
-                cdbiMaster.Update(dsMaster)
-                RaiseEvent OnDeleted()
+                ' Update and OnDeleted run only when no handler vetoed the removal.
+                If AllowDelete = True Then
+                    bsMaster.RemoveCurrent()
+                    Me.SetCursor(Cursors.WaitCursor)
+                    cdbiMaster.Update(dsMaster)
+                    RaiseEvent OnDeleted()
+                End If
             ElseIf MsgBox("Você tem certeza que deseja remover o registro atual?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, Me.DialogsTitle) = MsgBoxResult.Yes Then
                 Dim AllowDelete As Boolean = True
                 RaiseEvent OnDelete(AllowDelete)
-                If AllowDelete = True Then bsMaster.RemoveCurrent()
-                Me.SetCursor(Cursors.WaitCursor)
-                cdbiMaster.Update(dsMaster)
-                RaiseEvent OnDeleted()
+                If AllowDelete = True Then
+                    bsMaster.RemoveCurrent()
+                    Me.SetCursor(Cursors.WaitCursor)
+                    cdbiMaster.Update(dsMaster)
+                    RaiseEvent OnDeleted()
+                End If
             End If
         Catch ex As Exception
             CatchException(ex, "Class frmMaster: Sub tsbDelete_Click")

@@ -246,25 +246,29 @@ Public Class frmMasterDetail
                 Dim AllowDelete As Boolean = True
                 RaiseEvent OnDelete(AllowDelete)
 
-                ' A veto from OnDelete keeps the row, but Update and OnDeleted still run.
-                If AllowDelete Then bsDetail.RemoveCurrent()
+                ' A veto from OnDelete keeps the row, and Update and OnDeleted do not run.
+                If AllowDelete Then
+                    bsDetail.RemoveCurrent()
 
-                SetCursor(Cursors.WaitCursor)
-                cdbiMasterDetail.Update(dsMasterDetail)
+                    SetCursor(Cursors.WaitCursor)
+                    cdbiMasterDetail.Update(dsMasterDetail)
 
-                RaiseEvent OnDeleted()
+                    RaiseEvent OnDeleted()
+                End If
 
             ElseIf MsgBox("Você tem certeza que deseja remover o registro atual?", MsgBoxStyle.Question Or MsgBoxStyle.YesNo, DialogsTitle) = MsgBoxResult.Yes Then
 
                 Dim AllowDelete As Boolean = True
                 RaiseEvent OnDelete(AllowDelete)
 
-                If AllowDelete Then bsDetail.RemoveCurrent()
+                If AllowDelete Then
+                    bsDetail.RemoveCurrent()
 
-                SetCursor(Cursors.WaitCursor)
-                cdbiMasterDetail.Update(dsMasterDetail)
+                    SetCursor(Cursors.WaitCursor)
+                    cdbiMasterDetail.Update(dsMasterDetail)
 
-                RaiseEvent OnDeleted()
+                    RaiseEvent OnDeleted()
+                End If
 
             End If
         Catch ex As Exception

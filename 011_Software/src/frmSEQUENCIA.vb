@@ -48,7 +48,8 @@ Public Class frmSEQUENCIA
     ''' </summary>
     Private Board As Byte                           ' Código da placa para a qual o comando foi executado
     ''' <summary>
-    ''' True means the last frame sent got no reply: AC_OnTimeout sets it and AC_OnWrite clears it.
+    ''' True means a frame of the current read or write got no reply: AC_OnTimeout sets it and
+    ''' AC_OnIdle clears it once Idle has been given it.
     ''' </summary>
     Private Timeout As Boolean                      ' Houve resposta ao comando executado
 
@@ -191,15 +192,15 @@ Public Class frmSEQUENCIA
             Select Case dsMain.Tables("T006_INTERFACES").Rows(0).Item("T006_I_DATA_BITS")
                 ' Code n gives DataBits n + 4, e.g. code 3 gives 7. An unlisted code leaves
                 ' DataBits at 0.
-                Case Is = 0 '5 bits
+                Case Is = 0 '4 bits
                     DataBits = 4
-                Case Is = 1 '6 bits
+                Case Is = 1 '5 bits
                     DataBits = 5
-                Case Is = 2 '7 bits
+                Case Is = 2 '6 bits
                     DataBits = 6
-                Case Is = 3 '8 bits
+                Case Is = 3 '7 bits
                     DataBits = 7
-                Case Is = 4 '9 bits
+                Case Is = 4 '8 bits
                     DataBits = 8
             End Select
 
@@ -839,15 +840,8 @@ Public Class frmSEQUENCIA
     Private Sub AC_OnWrite(ByVal Port As String, ByVal Buffer As Byte(), ByVal CommTimer As Double) Handles AC.OnWrite
 
         ' Raised for each frame sent. Byte 2 of the frame is kept as the command and byte 3 as the
-        ' board, and both Read and Idle depend on them. Timeout is cleared here for every frame,
-        ' so across the 12 or 96 frames of one button Idle only learns whether the last frame went
-        ' unanswered.
+        ' board, and both Read and Idle depend on them.
         Try
-
-            '------------------------------------------------------------------------------
-            ' O dispositivo respondeu ao comando? (FALSE=Sim / TRUE=Não)
-            '------------------------------------------------------------------------------
-            Timeout = False
 
             '------------------------------------------------------------------------------
             ' Armazena o número do comando executado
@@ -911,7 +905,7 @@ Public Class frmSEQUENCIA
     '------------------------------------------------------------------------------
     Private Sub AC_OnTimeout(ByVal Port As String) Handles AC.OnTimeout
 
-        ' Set when a frame gets no reply; the next AC_OnWrite clears it again.
+        ' Set when a frame gets no reply; it stays set for the rest of the read or write.
         Try
 
             '------------------------------------------------------------------------------
@@ -937,8 +931,9 @@ Public Class frmSEQUENCIA
     '------------------------------------------------------------------------------
     Private Sub AC_OnIdle(ByVal Port As String) Handles AC.OnIdle
 
-        ' The port is closed before Idle runs. Timeout is passed by value here, so Idle sees its
-        ' state after the last frame.
+        ' The port is closed before Idle runs. Timeout is passed by value here, so Idle learns
+        ' whether any of the 12 or 96 frames went unanswered, and is then cleared for the next
+        ' button.
         Try
 
             '------------------------------------------------------------------------------
@@ -955,6 +950,7 @@ Public Class frmSEQUENCIA
             ' Executa o encerramento na thread do formulário
             '------------------------------------------------------------------------------
             Invoke(Cmd, New Object() {Timeout})
+            Timeout = False
 
         Catch E As Exception
 
@@ -1037,7 +1033,7 @@ Public Class frmSEQUENCIA
                 '------------------------------------------------------------------------------
                 If Not Failure Then
 
-                    ' Title1 with Text1 on success; Title2 with Text2 when the last frame timed
+                    ' Title1 with Text1 on success; Title2 with Text2 when a frame timed
                     ' out.
                     MsgBox(MessageBoxText1(), MsgBoxStyle.Information, MessageBoxTitle1())
 
