@@ -39,6 +39,19 @@ Public Class PanelFormTests
                    Assert.Equal("7", FindControl(Of TextBox)(Clock, "TextBox1").Text)
                    Assert.True(WaitUntil(Function() Picker.Value >= New DateTime(2030, 5, 7, 0, 0, 1), 8), Picker.Value.ToString())
                    Assert.True(Picker.Value < New DateTime(2030, 5, 7, 0, 1, 0), Picker.Value.ToString())
+
+                   ' A write whose clock frame goes unanswered fails, though the frames after it
+                   ' answer: 3 tries of 500 ms drop it, and the panel is back within the next frame's.
+                   Execute(Database, "UPDATE T006_INTERFACES SET T006_I_TIMEOUT = 500")
+                   Clock.Close()
+                   Clock = New frmRELOGIO
+                   Clock.Show()
+                   Panel.Send("off 1")
+                   Click(Clock, "ToolStripButton2")
+                   Pump(2.2)
+                   Panel.Send("on 1")
+                   Assert.True(WaitUntil(Function() D.Messages.Count = 3, 10))
+                   Assert.Contains("Falha na escrita", D.Messages(2))
                End Using
            End Sub)
     End Sub

@@ -38,7 +38,7 @@ Public Class frmRELOGIO
     ''' </summary>
     Private Command As Byte
     ''' <summary>
-    ''' This is set by AC_OnTimeout, cleared by AC_OnWrite and passed to Idle as Failure.
+    ''' This is set by AC_OnTimeout, passed to Idle as Failure by AC_OnIdle and cleared there.
     ''' </summary>
     Private Timeout As Boolean
 
@@ -364,10 +364,8 @@ Public Class frmRELOGIO
     '''******************************************************************************
     Private Sub AC_OnWrite(ByVal Port As String, ByVal Buffer() As Byte, ByVal CommTimer As Double) Handles AC.OnWrite
         Try
-            Me.Timeout = False
             ' Byte 2 of each frame sent is its command code. Read and Idle act on the code of the
-            ' latest frame written. Timeout is cleared on every write, so only a timeout after the
-            ' latest write is reported.
+            ' latest frame written.
             Me.Command = CByte(Buffer(2))
         Catch Excp As Exception
             MsgBox("Class frmRELOGIO: Sub AC_OnRead" & vbNewLine & Excp.Message, MsgBoxStyle.Critical, Me.Text)
@@ -416,9 +414,10 @@ Public Class frmRELOGIO
             Me.AC.Close()
 
             Dim IdleDelegate As New Idle_Delegate(AddressOf Me.Idle)
-            ' The Timeout flag is passed as Failure. Idle chooses the success or error message
-            ' from it.
+            ' The Timeout flag is passed as Failure, so a write fails when any of its frames went
+            ' unanswered. Idle chooses the success or error message from it.
             Me.Invoke(IdleDelegate, New Object() {Me.Timeout})
+            Me.Timeout = False
         Catch Excp As Exception
             MsgBox("Class frmRELOGIO: Sub AC_OnRead" & vbNewLine & Excp.Message, MsgBoxStyle.Critical, Me.Text)
         End Try
