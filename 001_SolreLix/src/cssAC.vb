@@ -127,7 +127,7 @@ Public Class cssAC
                     ReDim Preserve MyBuffer(4)
                     ' The offset from 32001 is split low byte first. Register 32301 gives offset
                     ' 300, so byte 3 is 44 and byte 4 is 1.
-                    MyBuffer(3) = (Register - 32001 >> (0 << 3)) And &HFF : MyBuffer(4) = (Register - 32001 >> (1 << 3)) And &HFF
+                    MyBuffer(3) = (Register - 32001) And &HFF : MyBuffer(4) = ((Register - 32001) >> 8) And &HFF
                 Case 20
                     ReDim Preserve MyBuffer(4)
                     ' Offset into the block stored as one byte: register 20005 gives 4.
@@ -142,7 +142,7 @@ Public Class cssAC
                     ' The offset from 22001 is packed as (offset mod 8) in the high nibble and
                     ' (offset \ 8) in the low nibble. Register 22020 gives offset 19, so 3 and 2
                     ' make &H32.
-                    MyBuffer(3) = ((Register - 22001 - ((Register - 22001) \ 8) * 8) << 4) Or ((Register - 22001) \ 8)
+                    MyBuffer(3) = (((Register - 22001) Mod 8) << 4) Or ((Register - 22001) \ 8)
                     MyBuffer(4) = Buffer(5)
                 Case 23
                     ReDim Preserve MyBuffer(9)
