@@ -21,7 +21,7 @@ Public Class cssACM
             ' Records the announcer being addressed so that a timeout can be matched to it.
             ' The wire byte is 256 minus the address, so 253 gives 3. A byte of 0 gives 256,
             ' which CByte rejects, and the exception is reported through OnException.
-            Me.Destiny = CByte(255 - Buffer(1) + 1)
+            Me.Destination = CByte(255 - Buffer(1) + 1)
         Catch ex As Exception
             RaiseEvent OnException(Port, New Exception("Class cssACM: Sub AC_OnWrite" & vbCrLf & ex.Message))
         End Try
@@ -70,7 +70,7 @@ Public Class cssACM
     Private Sub AC_OnTimeout(ByVal Port As String) Handles AC.OnTimeout
         Try
             RaiseEvent OnTimeout(Port)
-            ' A timeout marks the announcer last written to, Destiny, as offline.
+            ' A timeout marks the announcer last written to, Destination, as offline.
             ProcessCommunicationFailure()
         Catch ex As Exception
             RaiseEvent OnException(Port, New Exception("Class cssACM: Sub AC_OnTimeout" & vbCrLf & ex.Message))
@@ -93,7 +93,7 @@ Public Class cssACM
     ''' Held while Commands is resized or its head is read. Code that touches Commands takes it
     ''' with SyncLock.
     ''' </summary>
-    Private ReadOnly Wait As New Object
+    Private ReadOnly CommandsLock As New Object
 #End Region
 #Region "Watchdog Timer"
     Private WithEvents WakeupTimer As New Timers.Timer
@@ -174,7 +174,7 @@ Public Class cssACM
         RearmAlarm = 5                              'Command Rearm Alarm
         AcknowledgeBuzzer = 6                       'Command Acknowledge Buzzer
     End Enum
-    Private Destiny As Byte                         'Announcer First Response Destination
+    Private Destination As Byte                    'Announcer First Response Destination
 #End Region
 #Region "cssACM Class Announcers Enums"
     Public Enum ePower
@@ -323,7 +323,7 @@ Public Class cssACM
 #End Region
 #Region "cssACM Class Process Communication Failure Methods"
     ''' <summary>
-    ''' Resets the announcer whose address matches Destiny. An announcer that is already offline
+    ''' Resets the announcer whose address matches Destination. An announcer that is already offline
     ''' raises no events again.
     ''' </summary>
     Private Sub ProcessCommunicationFailure()
@@ -334,7 +334,7 @@ Public Class cssACM
             For Count As Integer = 0 To Me.Announcers.Length - 1
                 ' Only the first entry with a given address is ever matched. AddAnnouncer does
                 ' not reject repeated addresses.
-                If Me.Announcers(Count).Address = Destiny Then
+                If Me.Announcers(Count).Address = Destination Then
                     If Me.Announcers(Count).State > 0 Then
                         'Initialize Announcers Variables
                         '-------------------------------
@@ -623,7 +623,7 @@ Public Class cssACM
             If Announcer.EventAddress < 1999 Then
                 ' Moves on to the next entry. After 1999 the walk ends as at a known entry, so
                 ' it covers at most 2000 entries.
-                Announcer.EventAddress += CType(1US, UInt16)
+                Announcer.EventAddress += 1US
             Else
                 For Index2 As Integer = 0 To 15
                     Announcer.PreviousEvent(Index2) = Announcer.CurrentEvent(Index2)
@@ -675,7 +675,7 @@ Public Class cssACM
         ' queue is read.
         'If not another request then check if was sent to acknowledge Buzzer
         '----------------------------------------------------------
-        SyncLock Wait
+        SyncLock CommandsLock
             If Not Commands Is Nothing Then
                 If Commands.Length > 0 Then
                     ' A queued command overrides every other next state. It stays at the head of
@@ -775,17 +775,17 @@ Public Class cssACM
                     ' Priority is slow blink, then fast blink, then on, then off. A cleared
                     ' blink bit selects blinking, and a set on/off bit selects on. Events are
                     ' raised only when the derived state changes.
-                    If (Announcer.LEDSlowBlinkState(Count1) And CByte(1 << Count2)) = CByte(0 << Count2) Then
+                    If (Announcer.LEDSlowBlinkState(Count1) And CByte(1 << Count2)) = 0 Then
                         If Not Announcer.LEDState(Count1 * 8 + Count2) = eLEDState.BlinkSlow Then
                             Announcer.LEDState(Count1 * 8 + Count2) = eLEDState.BlinkSlow
                             RaiseEvent OnAlarmLEDStateChange(Announcer.Address, CByte(Count1 * 8 + Count2 + 1), eLEDState.BlinkSlow)
                         End If
-                    ElseIf (Announcer.LEDFastBlinkState(Count1) And CByte(1 << Count2)) = CByte(0 << Count2) Then
+                    ElseIf (Announcer.LEDFastBlinkState(Count1) And CByte(1 << Count2)) = 0 Then
                         If Not Announcer.LEDState(Count1 * 8 + Count2) = eLEDState.BlinkFast Then
                             Announcer.LEDState(Count1 * 8 + Count2) = eLEDState.BlinkFast
                             RaiseEvent OnAlarmLEDStateChange(Announcer.Address, CByte(Count1 * 8 + Count2 + 1), eLEDState.BlinkFast)
                         End If
-                    ElseIf (Announcer.LEDOnOffState(Count1) And CByte(1 << Count2)) <> CByte(0 << Count2) Then
+                    ElseIf (Announcer.LEDOnOffState(Count1) And CByte(1 << Count2)) <> 0 Then
                         If Not Announcer.LEDState(Count1 * 8 + Count2) = eLEDState.On Then
                             Announcer.LEDState(Count1 * 8 + Count2) = eLEDState.On
                             RaiseEvent OnAlarmLEDStateChange(Announcer.Address, CByte(Count1 * 8 + Count2 + 1), eLEDState.On)
@@ -818,7 +818,7 @@ Public Class cssACM
         For Count1 As Integer = 0 To 11
             For Count2 As Integer = 0 To 7
                 If (Announcer.Existence(Count1) And CByte(1 << Count2)) = CByte(1 << Count2) Then
-                    If (Announcer.OutputState(Count1) And CByte(1 << Count2)) = CByte(0 << Count2) Then
+                    If (Announcer.OutputState(Count1) And CByte(1 << Count2)) = 0 Then
                         RaiseEvent OnAlarmOutputStateChange(Announcer.Address, CByte(Count1 * 8 + Count2 + 1), ePower.Off)
                     Else
                         RaiseEvent OnAlarmOutputStateChange(Announcer.Address, CByte(Count1 * 8 + Count2 + 1), ePower.On)
@@ -867,7 +867,7 @@ Public Class cssACM
     ''' the queue.
     ''' </summary>
     Private Sub ProcessCommandResponse(ByRef Announcer As sAnnouncer, ByRef Commands() As eCommand)
-        SyncLock Wait
+        SyncLock CommandsLock
             ' Shifts the remaining commands left by one. With a single command the loop does
             ' nothing.
             For Index1 As Integer = 0 To Commands.Length - 2
@@ -905,29 +905,29 @@ Public Class cssACM
                         Case Is = 3
                             AC.CMD_08(Me.Announcers(AnnouncerCount).Address)
                         Case Is = 4
-                            AC.CMD_10(Me.Announcers(AnnouncerCount).Address, CByte(0))
+                            AC.CMD_10(Me.Announcers(AnnouncerCount).Address, 0)
                         Case Is = 5
-                            AC.CMD_10(Me.Announcers(AnnouncerCount).Address, CByte(1))
+                            AC.CMD_10(Me.Announcers(AnnouncerCount).Address, 1)
                         Case Is = 6
-                            AC.CMD_10(Me.Announcers(AnnouncerCount).Address, CByte(2))
+                            AC.CMD_10(Me.Announcers(AnnouncerCount).Address, 2)
                         Case Is = 7
-                            AC.CMD_10(Me.Announcers(AnnouncerCount).Address, CByte(3))
+                            AC.CMD_10(Me.Announcers(AnnouncerCount).Address, 3)
                         Case Is = 8
-                            AC.CMD_10(Me.Announcers(AnnouncerCount).Address, CByte(4))
+                            AC.CMD_10(Me.Announcers(AnnouncerCount).Address, 4)
                         Case Is = 9
-                            AC.CMD_10(Me.Announcers(AnnouncerCount).Address, CByte(5))
+                            AC.CMD_10(Me.Announcers(AnnouncerCount).Address, 5)
                         Case Is = 10
-                            AC.CMD_10(Me.Announcers(AnnouncerCount).Address, CByte(6))
+                            AC.CMD_10(Me.Announcers(AnnouncerCount).Address, 6)
                         Case Is = 11
-                            AC.CMD_10(Me.Announcers(AnnouncerCount).Address, CByte(7))
+                            AC.CMD_10(Me.Announcers(AnnouncerCount).Address, 7)
                         Case Is = 12
-                            AC.CMD_10(Me.Announcers(AnnouncerCount).Address, CByte(8))
+                            AC.CMD_10(Me.Announcers(AnnouncerCount).Address, 8)
                         Case Is = 13
-                            AC.CMD_10(Me.Announcers(AnnouncerCount).Address, CByte(9))
+                            AC.CMD_10(Me.Announcers(AnnouncerCount).Address, 9)
                         Case Is = 14
-                            AC.CMD_10(Me.Announcers(AnnouncerCount).Address, CByte(10))
+                            AC.CMD_10(Me.Announcers(AnnouncerCount).Address, 10)
                         Case Is = 15
-                            AC.CMD_10(Me.Announcers(AnnouncerCount).Address, CByte(11))
+                            AC.CMD_10(Me.Announcers(AnnouncerCount).Address, 11)
                         Case Is = 16
                             AC.CMD_00(Me.Announcers(AnnouncerCount).Address)
                         Case Is = 17
@@ -1129,8 +1129,8 @@ Public Class cssACM
         Else
             ReDim Preserve Announcers(Announcers.Length)
         End If
-        ' Holds Wait only while Commands is resized.
-        SyncLock Wait
+        ' Holds CommandsLock only while Commands is resized.
+        SyncLock CommandsLock
             If Commands Is Nothing Then
                 ReDim Commands(0)
             Else
@@ -1306,7 +1306,7 @@ Public Class cssACM
             If Announcers(Index).Address = Address Then Exit For
         Next
         If Index = Announcers.Length Then Throw New Exception("Class cssACM: Sub SendCommand" & vbCrLf & "Invalid address.")
-        SyncLock Wait
+        SyncLock CommandsLock
             ' A queue is Nothing before the first command and empty after its last command was
             ' answered. Both cases are handled here.
             If Commands(Index) Is Nothing Then
