@@ -42,7 +42,7 @@ Public Class cssAMC
         Try
             RaiseEvent OnWrite(Port, Buffer, CommTimer)
         Catch ex As System.Exception
-            RaiseEvent OnException(Port, New System.Exception("Class cssAMC: Sub AMP_OnWrite" & Chr(13) & Chr(10) & ex.Message))
+            RaiseEvent OnException(Port, New System.Exception("Class cssAMC: Sub AMP_OnWrite" & vbCrLf & ex.Message))
         End Try
     End Sub
 
@@ -50,7 +50,7 @@ Public Class cssAMC
         Try
             RaiseEvent OnRead(Port, Buffer, CommTimer)
         Catch ex As System.Exception
-            RaiseEvent OnException(Port, New System.Exception("Class cssAMC: Sub AMP_OnRead" & Chr(13) & Chr(10) & ex.Message))
+            RaiseEvent OnException(Port, New System.Exception("Class cssAMC: Sub AMP_OnRead" & vbCrLf & ex.Message))
         End Try
     End Sub
 
@@ -58,7 +58,7 @@ Public Class cssAMC
         Try
             RaiseEvent OnBusy(Port)
         Catch ex As System.Exception
-            RaiseEvent OnException(Port, New System.Exception("Class cssAMC: Sub AMP_OnBusy" & Chr(13) & Chr(10) & ex.Message))
+            RaiseEvent OnException(Port, New System.Exception("Class cssAMC: Sub AMP_OnBusy" & vbCrLf & ex.Message))
         End Try
     End Sub
 
@@ -66,7 +66,7 @@ Public Class cssAMC
         Try
             RaiseEvent OnIdle(Port)
         Catch ex As System.Exception
-            RaiseEvent OnException(Port, New System.Exception("Class cssAMC: Sub AMP_OnIdle" & Chr(13) & Chr(10) & ex.Message))
+            RaiseEvent OnException(Port, New System.Exception("Class cssAMC: Sub AMP_OnIdle" & vbCrLf & ex.Message))
         End Try
     End Sub
 
@@ -74,7 +74,7 @@ Public Class cssAMC
         Try
             RaiseEvent OnSet(Port, Pin, State, CommTimer)
         Catch ex As System.Exception
-            RaiseEvent OnException(Port, New System.Exception("Class cssAMC: Sub AMP_OnSet" & Chr(13) & Chr(10) & ex.Message))
+            RaiseEvent OnException(Port, New System.Exception("Class cssAMC: Sub AMP_OnSet" & vbCrLf & ex.Message))
         End Try
     End Sub
 
@@ -82,7 +82,7 @@ Public Class cssAMC
         Try
             RaiseEvent OnGet(Port, Pin, State, CommTimer)
         Catch ex As System.Exception
-            RaiseEvent OnException(Port, New System.Exception("Class cssAMC: Sub AMP_OnGet" & Chr(13) & Chr(10) & ex.Message))
+            RaiseEvent OnException(Port, New System.Exception("Class cssAMC: Sub AMP_OnGet" & vbCrLf & ex.Message))
         End Try
     End Sub
 
@@ -90,7 +90,7 @@ Public Class cssAMC
         Try
             RaiseEvent OnTimeout(Port)
         Catch ex As System.Exception
-            RaiseEvent OnException(Port, New System.Exception("Class cssAMC: Sub AMP_OnTimeout" & Chr(13) & Chr(10) & ex.Message))
+            RaiseEvent OnException(Port, New System.Exception("Class cssAMC: Sub AMP_OnTimeout" & vbCrLf & ex.Message))
         End Try
     End Sub
 
@@ -102,7 +102,7 @@ Public Class cssAMC
         Try
             RaiseEvent OnException(Port, Exception)
         Catch ex As System.Exception
-            RaiseEvent OnException(Port, New System.Exception("Class cssAMC: Sub AMP_OnException" & Chr(13) & Chr(10) & ex.Message))
+            RaiseEvent OnException(Port, New System.Exception("Class cssAMC: Sub AMP_OnException" & vbCrLf & ex.Message))
         End Try
     End Sub
 
@@ -154,7 +154,6 @@ Public Class cssAMC
     ''' Dispose.
     ''' </summary>
     Public Sub New(ByVal ComTimeout As Integer, ByVal RetryTotal As Integer, ByVal CommsDelay As Integer)
-        MyBase.New()
         AMP = New cssAMP(ComTimeout, RetryTotal, CommsDelay)
     End Sub
 
@@ -167,7 +166,7 @@ Public Class cssAMC
         Catch ex As System.Exception
             ' Only the caught message is carried on, behind a class and method prefix on its own
             ' line. The original exception is not kept as InnerException.
-            Throw New System.Exception("Class cssAMC: Sub FunctionAdd" & Chr(13) & Chr(10) & ex.Message)
+            Throw New System.Exception("Class cssAMC: Sub FunctionAdd" & vbCrLf & ex.Message)
         End Try
     End Sub
 
@@ -175,7 +174,7 @@ Public Class cssAMC
         Try
             AMP.FunctionClear()
         Catch ex As System.Exception
-            Throw New System.Exception("Class cssAMC: Sub FunctionClear" & Chr(13) & Chr(10) & ex.Message)
+            Throw New System.Exception("Class cssAMC: Sub FunctionClear" & vbCrLf & ex.Message)
         End Try
     End Sub
 
@@ -183,7 +182,7 @@ Public Class cssAMC
         Try
             AMP.Open(PortName, BaudRate, DataBits, Parity, StopBits)
         Catch ex As System.Exception
-            Throw New System.Exception("Class cssAMC: Sub Open" & Chr(13) & Chr(10) & ex.Message)
+            Throw New System.Exception("Class cssAMC: Sub Open" & vbCrLf & ex.Message)
         End Try
     End Sub
 
@@ -191,7 +190,7 @@ Public Class cssAMC
         Try
             AMP.Close()
         Catch ex As System.Exception
-            Throw New System.Exception("Class cssAMC: Sub Close" & Chr(13) & Chr(10) & ex.Message)
+            Throw New System.Exception("Class cssAMC: Sub Close" & vbCrLf & ex.Message)
         End Try
     End Sub
 
@@ -207,7 +206,7 @@ Public Class cssAMC
             ' to 6001.
             AMP.ReadDiscreteInputs(Address, 1, 96)
         Catch ex As System.Exception
-            Throw New System.Exception("Class cssAMC: Sub CMD_00" & Chr(13) & Chr(10) & ex.Message)
+            Throw New System.Exception("Class cssAMC: Sub CMD_00" & vbCrLf & ex.Message)
         End Try
     End Sub
 
@@ -218,7 +217,7 @@ Public Class cssAMC
             End If
             AMP.ReadDiscreteInputs(Address, 1001, 96)
         Catch ex As System.Exception
-            Throw New System.Exception("Class cssAMC: Sub CMD_01" & Chr(13) & Chr(10) & ex.Message)
+            Throw New System.Exception("Class cssAMC: Sub CMD_01" & vbCrLf & ex.Message)
         End Try
     End Sub
 
@@ -229,7 +228,7 @@ Public Class cssAMC
             End If
             AMP.ReadDiscreteInputs(Address, 2001, 96)
         Catch ex As System.Exception
-            Throw New System.Exception("Class cssAMC: Sub CMD_02" & Chr(13) & Chr(10) & ex.Message)
+            Throw New System.Exception("Class cssAMC: Sub CMD_02" & vbCrLf & ex.Message)
         End Try
     End Sub
 
@@ -240,7 +239,7 @@ Public Class cssAMC
             End If
             AMP.ReadDiscreteInputs(Address, 3001, 96)
         Catch ex As System.Exception
-            Throw New System.Exception("Class cssAMC: Sub CMD_03" & Chr(13) & Chr(10) & ex.Message)
+            Throw New System.Exception("Class cssAMC: Sub CMD_03" & vbCrLf & ex.Message)
         End Try
     End Sub
 
@@ -251,7 +250,7 @@ Public Class cssAMC
             End If
             AMP.ReadDiscreteInputs(Address, 4001, 96)
         Catch ex As System.Exception
-            Throw New System.Exception("Class cssAMC: Sub CMD_04" & Chr(13) & Chr(10) & ex.Message)
+            Throw New System.Exception("Class cssAMC: Sub CMD_04" & vbCrLf & ex.Message)
         End Try
     End Sub
 
@@ -262,7 +261,7 @@ Public Class cssAMC
             End If
             AMP.ReadDiscreteInputs(Address, 5001, 96)
         Catch ex As System.Exception
-            Throw New System.Exception("Class cssAMC: Sub CMD_05" & Chr(13) & Chr(10) & ex.Message)
+            Throw New System.Exception("Class cssAMC: Sub CMD_05" & vbCrLf & ex.Message)
         End Try
     End Sub
 
@@ -273,7 +272,7 @@ Public Class cssAMC
             End If
             AMP.ReadDiscreteInputs(Address, 6001, 96)
         Catch ex As System.Exception
-            Throw New System.Exception("Class cssAMC: Sub CMD_06" & Chr(13) & Chr(10) & ex.Message)
+            Throw New System.Exception("Class cssAMC: Sub CMD_06" & vbCrLf & ex.Message)
         End Try
     End Sub
 
@@ -290,7 +289,7 @@ Public Class cssAMC
             ' to CMD_06 read.
             AMP.ReadInputRegisters(Address, 7001 + (8 * Board), 8)
         Catch ex As System.Exception
-            Throw New System.Exception("Class cssAMC: Sub CMD_07" & Chr(13) & Chr(10) & ex.Message)
+            Throw New System.Exception("Class cssAMC: Sub CMD_07" & vbCrLf & ex.Message)
         End Try
     End Sub
 
@@ -302,7 +301,7 @@ Public Class cssAMC
             ' This reads a single register. CMD_09 reads 8 registers from 9001.
             AMP.ReadInputRegisters(Address, 8001, 1)
         Catch ex As System.Exception
-            Throw New System.Exception("Class cssAMC: Sub CMD_08" & Chr(13) & Chr(10) & ex.Message)
+            Throw New System.Exception("Class cssAMC: Sub CMD_08" & vbCrLf & ex.Message)
         End Try
     End Sub
 
@@ -313,7 +312,7 @@ Public Class cssAMC
             End If
             AMP.ReadInputRegisters(Address, 9001, 8)
         Catch ex As System.Exception
-            Throw New System.Exception("Class cssAMC: Sub CMD_09" & Chr(13) & Chr(10) & ex.Message)
+            Throw New System.Exception("Class cssAMC: Sub CMD_09" & vbCrLf & ex.Message)
         End Try
     End Sub
 
@@ -326,7 +325,7 @@ Public Class cssAMC
             ' 15001.
             AMP.WriteSingleCoil(Address, 10001, &HFF00)
         Catch ex As System.Exception
-            Throw New System.Exception("Class cssAMC: Sub CMD_0A" & Chr(13) & Chr(10) & ex.Message)
+            Throw New System.Exception("Class cssAMC: Sub CMD_0A" & vbCrLf & ex.Message)
         End Try
     End Sub
 
@@ -337,7 +336,7 @@ Public Class cssAMC
             End If
             AMP.WriteSingleCoil(Address, 11001, &HFF00)
         Catch ex As System.Exception
-            Throw New System.Exception("Class cssAMC: Sub CMD_0B" & Chr(13) & Chr(10) & ex.Message)
+            Throw New System.Exception("Class cssAMC: Sub CMD_0B" & vbCrLf & ex.Message)
         End Try
     End Sub
 
@@ -348,7 +347,7 @@ Public Class cssAMC
             End If
             AMP.WriteSingleCoil(Address, 12001, &HFF00)
         Catch ex As System.Exception
-            Throw New System.Exception("Class cssAMC: Sub CMD_0C" & Chr(13) & Chr(10) & ex.Message)
+            Throw New System.Exception("Class cssAMC: Sub CMD_0C" & vbCrLf & ex.Message)
         End Try
     End Sub
 
@@ -359,7 +358,7 @@ Public Class cssAMC
             End If
             AMP.WriteSingleCoil(Address, 13001, &HFF00)
         Catch ex As System.Exception
-            Throw New System.Exception("Class cssAMC: Sub CMD_0D" & Chr(13) & Chr(10) & ex.Message)
+            Throw New System.Exception("Class cssAMC: Sub CMD_0D" & vbCrLf & ex.Message)
         End Try
     End Sub
 
@@ -370,7 +369,7 @@ Public Class cssAMC
             End If
             AMP.WriteSingleCoil(Address, 14001, &HFF00)
         Catch ex As System.Exception
-            Throw New System.Exception("Class cssAMC: Sub CMD_0E" & Chr(13) & Chr(10) & ex.Message)
+            Throw New System.Exception("Class cssAMC: Sub CMD_0E" & vbCrLf & ex.Message)
         End Try
     End Sub
 
@@ -381,7 +380,7 @@ Public Class cssAMC
             End If
             AMP.WriteSingleCoil(Address, 15001, &HFF00)
         Catch ex As System.Exception
-            Throw New System.Exception("Class cssAMC: Sub CMD_0F" & Chr(13) & Chr(10) & ex.Message)
+            Throw New System.Exception("Class cssAMC: Sub CMD_0F" & vbCrLf & ex.Message)
         End Try
     End Sub
 
@@ -397,7 +396,7 @@ Public Class cssAMC
             ' (&H10 * 1000 + 1).
             AMP.ReadInputRegisters(Address, 16001 + (8 * Board), 8)
         Catch ex As System.Exception
-            Throw New System.Exception("Class cssAMC: Sub CMD_10" & Chr(13) & Chr(10) & ex.Message)
+            Throw New System.Exception("Class cssAMC: Sub CMD_10" & vbCrLf & ex.Message)
         End Try
     End Sub
 
@@ -423,7 +422,7 @@ Public Class cssAMC
                 AMP.WriteSingleCoil(Address, 17001, &HFF00)
             End If
         Catch ex As System.Exception
-            Throw New System.Exception("Class cssAMC: Sub CMD_11" & Chr(13) & Chr(10) & ex.Message)
+            Throw New System.Exception("Class cssAMC: Sub CMD_11" & vbCrLf & ex.Message)
         End Try
     End Sub
 
@@ -438,7 +437,7 @@ Public Class cssAMC
             End If
             AMP.WriteSingleRegister(Address, 18001, Adjust)
         Catch ex As System.Exception
-            Throw New System.Exception("Class cssAMC: Sub CMD_12" & Chr(13) & Chr(10) & ex.Message)
+            Throw New System.Exception("Class cssAMC: Sub CMD_12" & vbCrLf & ex.Message)
         End Try
     End Sub
 
@@ -453,7 +452,7 @@ Public Class cssAMC
             End If
             AMP.ReadEvent(Address, [Event])
         Catch ex As System.Exception
-            Throw New System.Exception("Class cssAMC: Sub CMD_13" & Chr(13) & Chr(10) & ex.Message)
+            Throw New System.Exception("Class cssAMC: Sub CMD_13" & vbCrLf & ex.Message)
         End Try
     End Sub
 
@@ -469,7 +468,7 @@ Public Class cssAMC
             ' without a range check.
             AMP.WriteSingleRegister(Address, 20001 + Board, Polarity)
         Catch ex As System.Exception
-            Throw New System.Exception("Class cssAMC: Sub CMD_14" & Chr(13) & Chr(10) & ex.Message)
+            Throw New System.Exception("Class cssAMC: Sub CMD_14" & vbCrLf & ex.Message)
         End Try
     End Sub
 
@@ -485,7 +484,7 @@ Public Class cssAMC
             ' without a range check.
             AMP.WriteSingleRegister(Address, 21001 + Board, Existence)
         Catch ex As System.Exception
-            Throw New System.Exception("Class cssAMC: Sub CMD_15" & Chr(13) & Chr(10) & ex.Message)
+            Throw New System.Exception("Class cssAMC: Sub CMD_15" & vbCrLf & ex.Message)
         End Try
     End Sub
 
@@ -526,7 +525,7 @@ Public Class cssAMC
             ' give 22001 + 16 + 5 = 22022. Boards 0 to 11 and alarms 0 to 7 cover 22001 to 22096.
             AMP.WriteSingleRegister(Address, 22001 + ((Board * 8) + Alarm), Sequence)
         Catch ex As System.Exception
-            Throw New System.Exception("Class cssAMC: Sub CMD_16" & Chr(13) & Chr(10) & ex.Message)
+            Throw New System.Exception("Class cssAMC: Sub CMD_16" & vbCrLf & ex.Message)
         End Try
     End Sub
 
@@ -537,18 +536,18 @@ Public Class cssAMC
             End If
             Dim YearStr, MonthStr, DayStr, DOWStr, HourStr, MinuteStr, SecondStr As String
             ' This takes the third and fourth characters of the year, which for a four-digit year
-            ' are its last two digits. The other fields are left-padded with "0" (Chr(48)) to
+            ' are its last two digits. The other fields are left-padded with "0" to
             ' exactly two characters, so every field is two digits wide.
             YearStr = Mid(DTH.Year, 3, 2)
-            MonthStr = New String(Chr(48), 2 - DTH.Month.ToString.Length) & DTH.Month.ToString
-            DayStr = New String(Chr(48), 2 - DTH.Day.ToString.Length) & DTH.Day.ToString
+            MonthStr = New String("0"c, 2 - DTH.Month.ToString.Length) & DTH.Month.ToString
+            DayStr = New String("0"c, 2 - DTH.Day.ToString.Length) & DTH.Day.ToString
             ' DayOfWeek is converted through its numeric value, so Sunday is sent as "00" and
             ' Saturday as "06".
-            DOWStr = New String(Chr(48), 2 - CByte(DTH.DayOfWeek).ToString.Length) & CByte(DTH.DayOfWeek).ToString
-            HourStr = New String(Chr(48), 2 - DTH.Hour.ToString.Length) & DTH.Hour.ToString
-            MinuteStr = New String(Chr(48), 2 - DTH.Minute.ToString.Length) & DTH.Minute.ToString
-            SecondStr = New String(Chr(48), 2 - DTH.Second.ToString.Length) & DTH.Second.ToString
-            Dim MyDTH As Object = YearStr & MonthStr & DayStr & DOWStr & HourStr & MinuteStr & SecondStr
+            DOWStr = New String("0"c, 2 - CByte(DTH.DayOfWeek).ToString.Length) & CByte(DTH.DayOfWeek).ToString
+            HourStr = New String("0"c, 2 - DTH.Hour.ToString.Length) & DTH.Hour.ToString
+            MinuteStr = New String("0"c, 2 - DTH.Minute.ToString.Length) & DTH.Minute.ToString
+            SecondStr = New String("0"c, 2 - DTH.Second.ToString.Length) & DTH.Second.ToString
+            Dim MyDTH As String = YearStr & MonthStr & DayStr & DOWStr & HourStr & MinuteStr & SecondStr
             ' The upper bound 6 gives seven elements, 0 to 6, one register for each two-digit
             ' field.
             Dim MyDTHBCD(6) As UShort
@@ -556,18 +555,18 @@ Public Class cssAMC
             ' digit goes in the high nibble and the second in the low nibble. For example, minute
             ' 45 gives "45" and then 4 << 4 Or 5 = &H45. The seven registers are year, month, day,
             ' day of week, hour, minute and second.
-            MyDTHBCD(0) = CType((CType(Mid(MyDTH, 1, 1), UShort) << 4) Or (CType(Mid(MyDTH, 2, 1), UShort) << 0), UShort)
-            MyDTHBCD(1) = CType((CType(Mid(MyDTH, 3, 1), UShort) << 4) Or (CType(Mid(MyDTH, 4, 1), UShort) << 0), UShort)
-            MyDTHBCD(2) = CType((CType(Mid(MyDTH, 5, 1), UShort) << 4) Or (CType(Mid(MyDTH, 6, 1), UShort) << 0), UShort)
-            MyDTHBCD(3) = CType((CType(Mid(MyDTH, 7, 1), UShort) << 4) Or (CType(Mid(MyDTH, 8, 1), UShort) << 0), UShort)
-            MyDTHBCD(4) = CType((CType(Mid(MyDTH, 9, 1), UShort) << 4) Or (CType(Mid(MyDTH, 10, 1), UShort) << 0), UShort)
-            MyDTHBCD(5) = CType((CType(Mid(MyDTH, 11, 1), UShort) << 4) Or (CType(Mid(MyDTH, 12, 1), UShort) << 0), UShort)
-            MyDTHBCD(6) = CType((CType(Mid(MyDTH, 13, 1), UShort) << 4) Or (CType(Mid(MyDTH, 14, 1), UShort) << 0), UShort)
+            MyDTHBCD(0) = (CUShort(Mid(MyDTH, 1, 1)) << 4) Or CUShort(Mid(MyDTH, 2, 1))
+            MyDTHBCD(1) = (CUShort(Mid(MyDTH, 3, 1)) << 4) Or CUShort(Mid(MyDTH, 4, 1))
+            MyDTHBCD(2) = (CUShort(Mid(MyDTH, 5, 1)) << 4) Or CUShort(Mid(MyDTH, 6, 1))
+            MyDTHBCD(3) = (CUShort(Mid(MyDTH, 7, 1)) << 4) Or CUShort(Mid(MyDTH, 8, 1))
+            MyDTHBCD(4) = (CUShort(Mid(MyDTH, 9, 1)) << 4) Or CUShort(Mid(MyDTH, 10, 1))
+            MyDTHBCD(5) = (CUShort(Mid(MyDTH, 11, 1)) << 4) Or CUShort(Mid(MyDTH, 12, 1))
+            MyDTHBCD(6) = (CUShort(Mid(MyDTH, 13, 1)) << 4) Or CUShort(Mid(MyDTH, 14, 1))
             ' The registers start at 23001 (&H17 * 1000 + 1). The count of 7 registers matches 14
             ' bytes at two bytes per register.
             AMP.WriteMultipleRegisters(Address, 23001, 7, 14, MyDTHBCD)
         Catch ex As System.Exception
-            Throw New System.Exception("Class cssAMC: Sub CMD_17" & Chr(13) & Chr(10) & ex.Message)
+            Throw New System.Exception("Class cssAMC: Sub CMD_17" & vbCrLf & ex.Message)
         End Try
     End Sub
 
