@@ -277,7 +277,7 @@ Public Class cssAMP
         End Try
     End Function
 
-#Region " Contructors/Destructors "
+#Region " Constructors/Destructors "
 
     ''' <summary>
     ''' Each cleanup step has its own Try so one failure does not skip the rest. IsDisposed is set
@@ -356,7 +356,7 @@ Public Class cssAMP
 
 #Region "  Interface CI "
 
-    Public Sub FunctionAdd(ByVal [Function] As ifcCI.eFunction, Optional ByVal Pin As ifcCI.ePin = CType(0, ifcCI.ePin), Optional ByVal State As ifcCI.eState = CType(0, ifcCI.eState), Optional ByVal Timeout As UInt32 = CType(0, UInt32)) Implements ifcCI.FunctionAdd
+    Public Sub FunctionAdd(ByVal [Function] As ifcCI.eFunction, Optional ByVal Pin As ifcCI.ePin = Nothing, Optional ByVal State As ifcCI.eState = Nothing, Optional ByVal Timeout As UInt32 = 0) Implements ifcCI.FunctionAdd
         Try
 
             CI.FunctionAdd([Function], Pin, State, Timeout)
@@ -394,24 +394,24 @@ Public Class cssAMP
         End Try
     End Sub
 
-''' <summary>
-''' Clearing the queues matters: a send only starts when a new request brings the count to 1, so
-''' leftovers would stall every later request. If CI.Close throws, the queues stay as they were.
-''' </summary>
-Public Sub Close() Implements ifcCI.Close
-    Try
+    ''' <summary>
+    ''' Clearing the queues matters: a send only starts when a new request brings the count to 1, so
+    ''' leftovers would stall every later request. If CI.Close throws, the queues stay as they were.
+    ''' </summary>
+    Public Sub Close() Implements ifcCI.Close
+        Try
 
-        CI.Close()
+            CI.Close()
 
-        WriteQueue.Clear()
-        ReadQueue.Clear()
+            WriteQueue.Clear()
+            ReadQueue.Clear()
 
-    Catch exc As Exception
+        Catch exc As Exception
 
-        Throw New Exception("Class cssAMP: Sub Close" & vbCrLf & exc.Message)
+            Throw New Exception("Class cssAMP: Sub Close" & vbCrLf & exc.Message)
 
-    End Try
-End Sub
+        End Try
+    End Sub
 
     Public Sub ReadDiscreteInputs(ByVal Address As Byte, ByVal Starting_Address As UInt16, ByVal Quantity_of_Inputs As UInt16)
         Try
