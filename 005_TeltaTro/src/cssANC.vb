@@ -541,24 +541,24 @@ Public Class cssANC : Implements COM_Interface.ifcCI, IDisposable
    ' Builds a 14-digit string of two-digit fields in this order: year (last two digits of the
    ' four-digit year), month, day, day of week, hour, minute, second. Each field is left-padded
    ' with "0", so month 7 becomes "07". DayOfWeek counts Sunday as 0 through Saturday as 6.
-   Dim ddDTH As Object = Mid(DTH.Year, 3, 2) + _
-    New String("0", 2 - CByte(DTH.Month).ToString.Length) + CByte(DTH.Month).ToString + _
-    New String("0", 2 - CByte(DTH.Day).ToString.Length) + CByte(DTH.Day).ToString + _
+   Dim ddDTH As String = Mid(DTH.Year, 3, 2) + _
+    New String("0", 2 - DTH.Month.ToString.Length) + DTH.Month.ToString + _
+    New String("0", 2 - DTH.Day.ToString.Length) + DTH.Day.ToString + _
     New String("0", 2 - CByte(DTH.DayOfWeek).ToString.Length) + CByte(DTH.DayOfWeek).ToString + _
-    New String("0", 2 - CByte(DTH.Hour).ToString.Length) + CByte(DTH.Hour).ToString + _
-    New String("0", 2 - CByte(DTH.Minute).ToString.Length) + CByte(DTH.Minute).ToString + _
-    New String("0", 2 - CByte(DTH.Second).ToString.Length) + CByte(DTH.Second).ToString
+    New String("0", 2 - DTH.Hour.ToString.Length) + DTH.Hour.ToString + _
+    New String("0", 2 - DTH.Minute.ToString.Length) + DTH.Minute.ToString + _
+    New String("0", 2 - DTH.Second.ToString.Length) + DTH.Second.ToString
    Dim Buffer(6) As Byte
    ' Each pair of decimal digits is packed into one BCD byte, with the first digit in the high
    ' nibble. Minute "45" becomes &H45 and month "07" becomes &H07. The seven bytes follow the
    ' string order: year, month, day, weekday, hour, minute, second.
-   Buffer(0) = (CByte(Mid(ddDTH, 1, 1)) << 4) Or (CByte(Mid(ddDTH, 2, 1)) << 0)
-   Buffer(1) = (CByte(Mid(ddDTH, 3, 1)) << 4) Or (CByte(Mid(ddDTH, 4, 1)) << 0)
-   Buffer(2) = (CByte(Mid(ddDTH, 5, 1)) << 4) Or (CByte(Mid(ddDTH, 6, 1)) << 0)
-   Buffer(3) = (CByte(Mid(ddDTH, 7, 1)) << 4) Or (CByte(Mid(ddDTH, 8, 1)) << 0)
-   Buffer(4) = (CByte(Mid(ddDTH, 9, 1)) << 4) Or (CByte(Mid(ddDTH, 10, 1)) << 0)
-   Buffer(5) = (CByte(Mid(ddDTH, 11, 1)) << 4) Or (CByte(Mid(ddDTH, 12, 1)) << 0)
-   Buffer(6) = (CByte(Mid(ddDTH, 13, 1)) << 4) Or (CByte(Mid(ddDTH, 14, 1)) << 0)
+   Buffer(0) = (CByte(Mid(ddDTH, 1, 1)) << 4) Or CByte(Mid(ddDTH, 2, 1))
+   Buffer(1) = (CByte(Mid(ddDTH, 3, 1)) << 4) Or CByte(Mid(ddDTH, 4, 1))
+   Buffer(2) = (CByte(Mid(ddDTH, 5, 1)) << 4) Or CByte(Mid(ddDTH, 6, 1))
+   Buffer(3) = (CByte(Mid(ddDTH, 7, 1)) << 4) Or CByte(Mid(ddDTH, 8, 1))
+   Buffer(4) = (CByte(Mid(ddDTH, 9, 1)) << 4) Or CByte(Mid(ddDTH, 10, 1))
+   Buffer(5) = (CByte(Mid(ddDTH, 11, 1)) << 4) Or CByte(Mid(ddDTH, 12, 1))
+   Buffer(6) = (CByte(Mid(ddDTH, 13, 1)) << 4) Or CByte(Mid(ddDTH, 14, 1))
    'Acerto DDHDMADAYHOMOSEGU
    ANP.Write(Address, &H17, Buffer, 8)
   Catch ex As System.Exception
