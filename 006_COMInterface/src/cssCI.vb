@@ -1,8 +1,3 @@
-Imports System
-Imports Microsoft.VisualBasic.DateAndTime
-Imports Microsoft.VisualBasic.Strings
-Imports System.Runtime.InteropServices
-Imports System.Text.Encoding
 Imports Thread = System.Threading.Thread
 Imports ThreadPriority = System.Threading.ThreadPriority
 
@@ -40,7 +35,7 @@ Public Class cssCI : Implements ifcCI : Implements IDisposable
     ''' </summary>
     Private ReadOnly WriteLock As New Object
 
-    Public ReadOnly Property PortName()
+    Public ReadOnly Property PortName() As String
         Get
             PortName = SerialPort.PortName
         End Get
@@ -66,7 +61,7 @@ Public Class cssCI : Implements ifcCI : Implements IDisposable
             ' scale, e.g. 13:00:00.5 gives 46800.5.
             RaiseEvent OnRead(SerialPort.PortName, ReadBuffer, Timer)
         Catch ex As Exception
-            RaiseEvent OnException(SerialPort.PortName, New Exception("Class cssCI: Sub SerialPort_DataReceived" & Chr(13) & Chr(10) & ex.Message))
+            RaiseEvent OnException(SerialPort.PortName, New Exception("Class cssCI: Sub SerialPort_DataReceived" & vbCrLf & ex.Message))
         End Try
     End Sub
 
@@ -90,7 +85,7 @@ Public Class cssCI : Implements ifcCI : Implements IDisposable
             ' OnException.
             Throw New Exception("Timeout reading serial port.")
         Catch ex As Exception
-            RaiseEvent OnException(SerialPort.PortName, New Exception("Class cssCI: Sub DataTimeout_Elapsed" & Chr(13) & Chr(10) & ex.Message))
+            RaiseEvent OnException(SerialPort.PortName, New Exception("Class cssCI: Sub DataTimeout_Elapsed" & vbCrLf & ex.Message))
         End Try
     End Sub
 
@@ -121,7 +116,7 @@ Public Class cssCI : Implements ifcCI : Implements IDisposable
                     End If
             End Select
         Catch ex As Exception
-            RaiseEvent OnException(SerialPort.PortName, New Exception("Class cssCI: Sub SerialPort_PinChanged" & Chr(13) & Chr(10) & ex.Message))
+            RaiseEvent OnException(SerialPort.PortName, New Exception("Class cssCI: Sub SerialPort_PinChanged" & vbCrLf & ex.Message))
         End Try
     End Sub
 
@@ -129,7 +124,7 @@ Public Class cssCI : Implements ifcCI : Implements IDisposable
         Try
 
         Catch ex As Exception
-            RaiseEvent OnException(SerialPort.PortName, New Exception("Class cssCI: Sub SerialPort_ErrorReceived" & Chr(13) & Chr(10) & ex.Message))
+            RaiseEvent OnException(SerialPort.PortName, New Exception("Class cssCI: Sub SerialPort_ErrorReceived" & vbCrLf & ex.Message))
         End Try
     End Sub
 
@@ -145,7 +140,7 @@ Public Class cssCI : Implements ifcCI : Implements IDisposable
             End SyncLock
         Catch ex As Exception
             Try
-                RaiseEvent OnException(SerialPort.PortName, New Exception("Class cssCI: Sub WriteThread" & Chr(13) & Chr(10) & ex.Message))
+                RaiseEvent OnException(SerialPort.PortName, New Exception("Class cssCI: Sub WriteThread" & vbCrLf & ex.Message))
             Catch
                 ' Disposed while the steps ran: the port is gone and nobody waits for the report.
             End Try
@@ -180,12 +175,12 @@ Public Class cssCI : Implements ifcCI : Implements IDisposable
                 End Select
             Next
         Catch ex As Exception
-            Throw New Exception("Class cssCI: Sub ExecuteFunctions" & Chr(13) & Chr(10) & ex.Message)
+            Throw New Exception("Class cssCI: Sub ExecuteFunctions" & vbCrLf & ex.Message)
         End Try
     End Sub
 
     Private Sub ExecuteFunctionWRITE(ByVal Timeout As UInt32)
-        Dim TimeoutTick As Object
+        Dim TimeoutTick As Date
         Try
             SerialPort.Write(WriteBuffer, 0, WriteBuffer.Length)
             ' Timeout is in milliseconds, e.g. 2500 gives a deadline 2.5 s ahead; the deadline is
@@ -197,7 +192,7 @@ Public Class cssCI : Implements ifcCI : Implements IDisposable
             If SerialPort.BytesToWrite <> 0 Then Throw New Exception("WRITE function timeout.")
             RaiseEvent OnWrite(SerialPort.PortName, WriteBuffer, Timer)
         Catch ex As Exception
-            Throw New Exception("Class cssCI: Sub ExecuteFunctionWRITE" & Chr(13) & Chr(10) & ex.Message)
+            Throw New Exception("Class cssCI: Sub ExecuteFunctionWRITE" & vbCrLf & ex.Message)
         End Try
     End Sub
 
@@ -221,12 +216,12 @@ Public Class cssCI : Implements ifcCI : Implements IDisposable
                 Case Else
             End Select
         Catch ex As Exception
-            Throw New Exception("Class cssCI: Sub ExecuteFunctionSET" & Chr(13) & Chr(10) & ex.Message)
+            Throw New Exception("Class cssCI: Sub ExecuteFunctionSET" & vbCrLf & ex.Message)
         End Try
     End Sub
 
     Private Sub ExecuteFunctionGET(ByVal Pin As ePin, ByVal State As eState, ByVal Timeout As UInt32)
-        Dim TimeoutTick As Object
+        Dim TimeoutTick As Date
         Try
             Select Case Pin
                 Case ePin.RTS : Throw New Exception("RTS is an output pin.")
@@ -251,7 +246,7 @@ Public Class cssCI : Implements ifcCI : Implements IDisposable
                 Case Else
             End Select
         Catch ex As Exception
-            Throw New Exception("Class cssCI: Sub ExecuteFunctionGET" & Chr(13) & Chr(10) & ex.Message)
+            Throw New Exception("Class cssCI: Sub ExecuteFunctionGET" & vbCrLf & ex.Message)
         End Try
     End Sub
 
@@ -259,13 +254,13 @@ Public Class cssCI : Implements ifcCI : Implements IDisposable
     ''' This busy-waits on the calling thread and keeps a CPU core busy for the whole delay.
     ''' </summary>
     Private Sub ExecuteFunctionDELAY(ByVal Timeout As UInt32)
-        Dim TimeoutTick As Object
+        Dim TimeoutTick As Date
         Try
             TimeoutTick = Date.UtcNow.AddMilliseconds(Timeout)
             Do Until TimeoutTick < Date.UtcNow
             Loop
         Catch ex As Exception
-            Throw New Exception("Class cssCI: Sub ExecuteFunctionDELAY" & Chr(13) & Chr(10) & ex.Message)
+            Throw New Exception("Class cssCI: Sub ExecuteFunctionDELAY" & vbCrLf & ex.Message)
         End Try
     End Sub
 
@@ -347,7 +342,7 @@ Public Class cssCI : Implements ifcCI : Implements IDisposable
                 Functions.Add(ADUFunction)
             End SyncLock
         Catch ex As Exception
-            Throw New Exception("Class cssCI: Sub FunctionAdd" & Chr(13) & Chr(10) & ex.Message)
+            Throw New Exception("Class cssCI: Sub FunctionAdd" & vbCrLf & ex.Message)
         End Try
     End Sub
 
@@ -357,7 +352,7 @@ Public Class cssCI : Implements ifcCI : Implements IDisposable
                 Functions.Clear()
             End SyncLock
         Catch ex As Exception
-            Throw New Exception("Class cssCI: Sub FunctionClear" & Chr(13) & Chr(10) & ex.Message)
+            Throw New Exception("Class cssCI: Sub FunctionClear" & vbCrLf & ex.Message)
         End Try
     End Sub
 
@@ -370,7 +365,7 @@ Public Class cssCI : Implements ifcCI : Implements IDisposable
             SerialPort.StopBits = StopBits
             SerialPort.Open()
         Catch ex As Exception
-            Throw New Exception("Class cssCI: Sub Open" & Chr(13) & Chr(10) & ex.Message)
+            Throw New Exception("Class cssCI: Sub Open" & vbCrLf & ex.Message)
         End Try
     End Sub
 
@@ -382,7 +377,7 @@ Public Class cssCI : Implements ifcCI : Implements IDisposable
             ReadLength = 0
             SerialPort.Close()
         Catch ex As Exception
-            Throw New Exception("Class cssCI: Sub Close" & Chr(13) & Chr(10) & ex.Message)
+            Throw New Exception("Class cssCI: Sub Close" & vbCrLf & ex.Message)
         End Try
     End Sub
 
@@ -404,7 +399,7 @@ Public Class cssCI : Implements ifcCI : Implements IDisposable
             WriteThread.Priority = ThreadPriority.Highest
             WriteThread.Start(Copy)
         Catch ex As Exception
-            Throw New Exception("Class cssCI: Sub Write" & Chr(13) & Chr(10) & ex.Message)
+            Throw New Exception("Class cssCI: Sub Write" & vbCrLf & ex.Message)
         End Try
     End Sub
 
@@ -415,7 +410,7 @@ Public Class cssCI : Implements ifcCI : Implements IDisposable
         Try
             Read(UInt32.MaxValue, Timeout)
         Catch ex As Exception
-            Throw New Exception("Class cssCI: Sub ReadExisting" & Chr(13) & Chr(10) & ex.Message)
+            Throw New Exception("Class cssCI: Sub ReadExisting" & vbCrLf & ex.Message)
         End Try
     End Sub
 
@@ -435,7 +430,7 @@ Public Class cssCI : Implements ifcCI : Implements IDisposable
                 ComTimeout.Start()
             End If
         Catch ex As Exception
-            Throw New Exception("Class cssCI: Sub Read" & Chr(13) & Chr(10) & ex.Message)
+            Throw New Exception("Class cssCI: Sub Read" & vbCrLf & ex.Message)
         End Try
     End Sub
 
@@ -443,7 +438,7 @@ Public Class cssCI : Implements ifcCI : Implements IDisposable
         Try
             ExecuteFunctionSET(Pin, State)
         Catch ex As Exception
-            Throw New Exception("Class cssCI: Sub Set" & Chr(13) & Chr(10) & ex.Message)
+            Throw New Exception("Class cssCI: Sub Set" & vbCrLf & ex.Message)
         End Try
     End Sub
 
@@ -455,7 +450,7 @@ Public Class cssCI : Implements ifcCI : Implements IDisposable
         Try
             ExecuteFunctionGET(Pin, State, Timeout)
         Catch ex As Exception
-            Throw New Exception("Class cssCI: Sub Get" & Chr(13) & Chr(10) & ex.Message)
+            Throw New Exception("Class cssCI: Sub Get" & vbCrLf & ex.Message)
         End Try
     End Sub
 
@@ -464,9 +459,9 @@ Public Class cssCI : Implements ifcCI : Implements IDisposable
             SerialPort.DiscardInBuffer() 'Clear serial port read buffer
             ReDim ReadBuffer(-1)        'Clear stored data on object buffer
             ReadBuffer = Nothing        'Clear stored data on object buffer
-            ReadLength = 0              'Cancel any pending read operetion
+            ReadLength = 0              'Cancel any pending read operation
         Catch ex As Exception
-            Throw New Exception("Class cssCI: Sub Flush" & Chr(13) & Chr(10) & ex.Message)
+            Throw New Exception("Class cssCI: Sub Flush" & vbCrLf & ex.Message)
         End Try
     End Sub
 
@@ -474,7 +469,7 @@ Public Class cssCI : Implements ifcCI : Implements IDisposable
         Try
             ExecuteFunctionDELAY(Timeout)
         Catch ex As Exception
-            Throw New Exception("Class cssCI: Sub Delay" & Chr(13) & Chr(10) & ex.Message)
+            Throw New Exception("Class cssCI: Sub Delay" & vbCrLf & ex.Message)
         End Try
     End Sub
 
