@@ -155,11 +155,11 @@ namespace Control_Engine
                 {
                     // A MaxLength that cannot be converted to an integer throws, and the error is
                     // rethrown with this method's name.
-                    Control.MaxLength = Microsoft.VisualBasic.CompilerServices.Conversions.ToInteger(MaxLength);
+                    Control.MaxLength = int.Parse(MaxLength);
                     Control.KeyPress += OnTextBoxKeyPress;
                     Control.Leave += OnTextBoxLeave;
                 }
-                if (Binding != null & Member != null)
+                if (Binding != null && Member != null)
                 {
                     System.Windows.Forms.Binding BindTextBox = new System.Windows.Forms.Binding("Text", Binding, Member);
                     BindTextBox.Format += OnTextBoxBindingFormat;
@@ -190,7 +190,7 @@ namespace Control_Engine
                     // control. A rejected check box that is still bound will fail in Format.
                     Conversions.Add(new object[] { TrueValue, FalseValue, UncheckedValue, ElseValue }, Control.Name);
                 }
-                if (Binding != null & Member != null)
+                if (Binding != null && Member != null)
                 {
                     System.Windows.Forms.Binding BindCheckBox = new System.Windows.Forms.Binding("CheckState", Binding, Member);
                     BindCheckBox.Format += OnCheckBoxBindingFormat;
