@@ -84,7 +84,7 @@ Public Class cssANP
 			' rejected.
 			RaiseEvent OnRead(Port, Buffer, CommTimer)
 			
-			'Chechsum
+			'Checksum
 			Dim ResponseCheckSum As Byte = CheckSum(Buffer, Buffer.Length - 1)
 			
 			'Check Response
