@@ -55,7 +55,7 @@ namespace Mask_Engine
 
         // IsNumeric accepts a trailing minus, so a text ending in "-" is rejected separately to
         // keep the sign at the front.
-        if (Information.IsNumeric(t) & !(Strings.Mid(t, t.Length, 1) == "-")) return;
+        if (Information.IsNumeric(t) && Strings.Mid(t, t.Length, 1) != "-") return;
 
         // Setting KeyChar to '\0' cancels the key, so the box keeps its text unchanged.
         e.KeyChar = '\0';
@@ -108,9 +108,9 @@ namespace Mask_Engine
           case eMaskType.Alphanumeric:
             // Ctrl+C (3), Backspace (8), Ctrl+V (22) and Ctrl+Z (26) pass through; every other key
             // below 32 or above 127 is blocked.
-            if (!(Strings.Asc(e.KeyChar) == 3 | Strings.Asc(e.KeyChar) == 8 | Strings.Asc(e.KeyChar) == 22 | Strings.Asc(e.KeyChar) == 26))
+            if (!(Strings.Asc(e.KeyChar) == 3 || Strings.Asc(e.KeyChar) == 8 || Strings.Asc(e.KeyChar) == 22 || Strings.Asc(e.KeyChar) == 26))
             {
-              if (Strings.Asc(e.KeyChar) < 32 | Strings.Asc(e.KeyChar) > 127)
+              if (Strings.Asc(e.KeyChar) < 32 || Strings.Asc(e.KeyChar) > 127)
               {
                 e.KeyChar = '\0';
               }
@@ -120,7 +120,7 @@ namespace Mask_Engine
           case eMaskType.UnsignedInteger:
             if (!(Strings.Asc(e.KeyChar) == 8))
             {
-              if (Strings.Asc(e.KeyChar) < 48 | Strings.Asc(e.KeyChar) > 57)
+              if (Strings.Asc(e.KeyChar) < 48 || Strings.Asc(e.KeyChar) > 57)
               {
                 e.KeyChar = '\0';
                 return;
@@ -130,9 +130,9 @@ namespace Mask_Engine
             break;
 
           case eMaskType.SignedInteger:
-            if (!(Strings.Asc(e.KeyChar) == 8 | Strings.Asc(e.KeyChar) == 45))
+            if (!(Strings.Asc(e.KeyChar) == 8 || Strings.Asc(e.KeyChar) == 45))
             {
-              if (Strings.Asc(e.KeyChar) < 48 | Strings.Asc(e.KeyChar) > 57)
+              if (Strings.Asc(e.KeyChar) < 48 || Strings.Asc(e.KeyChar) > 57)
               {
                 e.KeyChar = '\0';
                 return;
@@ -144,9 +144,9 @@ namespace Mask_Engine
           case eMaskType.UnsignedDouble:
             // The decimal separator comes from how the current culture formats 0.1, so "0,1" makes
             // ',' the accepted key.
-            if (!(Strings.Asc(e.KeyChar) == 8 | Strings.Asc(e.KeyChar) == Strings.Asc(Strings.Mid(0.1.ToString(), 2, 1))))
+            if (!(Strings.Asc(e.KeyChar) == 8 || Strings.Asc(e.KeyChar) == Strings.Asc(Strings.Mid(0.1.ToString(), 2, 1))))
             {
-              if (Strings.Asc(e.KeyChar) < 48 | Strings.Asc(e.KeyChar) > 57)
+              if (Strings.Asc(e.KeyChar) < 48 || Strings.Asc(e.KeyChar) > 57)
               {
                 e.KeyChar = '\0';
                 return;
@@ -156,9 +156,9 @@ namespace Mask_Engine
             break;
 
           case eMaskType.SignedDouble:
-            if (!(Strings.Asc(e.KeyChar) == 8 | Strings.Asc(e.KeyChar) == Strings.Asc(Strings.Mid(0.1.ToString(), 2, 1)) | Strings.Asc(e.KeyChar) == 45))
+            if (!(Strings.Asc(e.KeyChar) == 8 || Strings.Asc(e.KeyChar) == Strings.Asc(Strings.Mid(0.1.ToString(), 2, 1)) || Strings.Asc(e.KeyChar) == 45))
             {
-              if (Strings.Asc(e.KeyChar) < 48 | Strings.Asc(e.KeyChar) > 57)
+              if (Strings.Asc(e.KeyChar) < 48 || Strings.Asc(e.KeyChar) > 57)
               {
                 e.KeyChar = '\0';
                 return;
@@ -254,21 +254,21 @@ namespace Mask_Engine
           switch (cFormatCharAscii[iCount])
           {
             case 63: //MASK = ?
-              if (!(sText[iCount] >= 32 & sText[iCount] <= 126))
+              if (!(sText[iCount] >= 32 && sText[iCount] <= 126))
               {
                 return false;
               }
               break;
 
             case 35: //MASK = #
-              if (!(cTestCharAscii[iCount] >= 48 & cTestCharAscii[iCount] <= 57))
+              if (!(cTestCharAscii[iCount] >= 48 && cTestCharAscii[iCount] <= 57))
               {
                 return false;
               }
               break;
 
             case 64: //MASK = @
-              if (!((cTestCharAscii[iCount] >= 65 & cTestCharAscii[iCount] <= 90) | (cTestCharAscii[iCount] >= 97 & cTestCharAscii[iCount] <= 122)))
+              if (!((cTestCharAscii[iCount] >= 65 && cTestCharAscii[iCount] <= 90) || (cTestCharAscii[iCount] >= 97 && cTestCharAscii[iCount] <= 122)))
               {
                 return false;
               }
