@@ -95,10 +95,10 @@ Public Class cssDI
         For Each Column As DataColumn In e.Row.Table.Columns
             If Column.AutoIncrement Then
                 Using Command As New SqliteCommand("SELECT last_insert_rowid()", CType(e.Command.Connection, SqliteConnection), CType(e.Command.Transaction, SqliteTransaction))
-                    Dim [ReadOnly] As Boolean = Column.ReadOnly
+                    Dim WasReadOnly As Boolean = Column.ReadOnly
                     Column.ReadOnly = False
                     e.Row(Column) = Command.ExecuteScalar()
-                    Column.ReadOnly = [ReadOnly]
+                    Column.ReadOnly = WasReadOnly
                 End Using
             End If
         Next
