@@ -32,11 +32,11 @@ Public Class EngineTests
         Dim Move As New ToolStripButton With {.Name = "tsbMoveNext"}
         Dim Locked As New ToolStripButton With {.Name = "tsbDelete"}
         Dim Grid As New DataGridView With {.Name = "dgvMaster"}
-        EE.AddSupervisedControl(Add, cssEE.eEnablingType.n1_n2)
+        EE.AddSupervisedControl(Add, cssEE.eEnablingType.Addable)
         EE.AddSupervisedControl(Edit, cssEE.eEnablingType.Editable)
         EE.AddSupervisedControl(Save, cssEE.eEnablingType.Restrained)
-        EE.AddSupervisedControl(Move, cssEE.eEnablingType.n2_n5n6)
-        EE.AddSupervisedControl(Locked, cssEE.eEnablingType.along)
+        EE.AddSupervisedControl(Move, cssEE.eEnablingType.Scrollable)
+        EE.AddSupervisedControl(Locked, cssEE.eEnablingType.Forbidden)
         EE.AddSupervisedControl(Grid, cssEE.eEnablingType.Supervised_SearchField)
         Assert.False(EE.AddSupervisedControl(New ToolStripButton With {.Name = "tsbAdd"}, cssEE.eEnablingType.Forbidden))
 

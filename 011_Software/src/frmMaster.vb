@@ -81,10 +81,10 @@ Public Class frmMaster
             Me.cceMaster.AddSupervisedControl(Me.tsbSave, Enabling_Engine.cssEE.eEnablingType.Restrained)
             Me.cceMaster.AddSupervisedControl(Me.tsbCancel, Enabling_Engine.cssEE.eEnablingType.Restrained)
             If AllowScroll = True Then
-                Me.cceMaster.AddSupervisedControl(Me.tsbMoveFirst, Enabling_Engine.cssEE.eEnablingType.Scrolable)
-                Me.cceMaster.AddSupervisedControl(Me.tsbMovePrevious, Enabling_Engine.cssEE.eEnablingType.Scrolable)
-                Me.cceMaster.AddSupervisedControl(Me.tsbMoveNext, Enabling_Engine.cssEE.eEnablingType.Scrolable)
-                Me.cceMaster.AddSupervisedControl(Me.tsbMoveLast, Enabling_Engine.cssEE.eEnablingType.Scrolable)
+                Me.cceMaster.AddSupervisedControl(Me.tsbMoveFirst, Enabling_Engine.cssEE.eEnablingType.Scrollable)
+                Me.cceMaster.AddSupervisedControl(Me.tsbMovePrevious, Enabling_Engine.cssEE.eEnablingType.Scrollable)
+                Me.cceMaster.AddSupervisedControl(Me.tsbMoveNext, Enabling_Engine.cssEE.eEnablingType.Scrollable)
+                Me.cceMaster.AddSupervisedControl(Me.tsbMoveLast, Enabling_Engine.cssEE.eEnablingType.Scrollable)
             Else
                 Me.cceMaster.AddSupervisedControl(Me.tsbMoveFirst, Enabling_Engine.cssEE.eEnablingType.Forbidden)
                 Me.cceMaster.AddSupervisedControl(Me.tsbMovePrevious, Enabling_Engine.cssEE.eEnablingType.Forbidden)

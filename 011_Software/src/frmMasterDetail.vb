@@ -93,39 +93,39 @@ Public Class frmMasterDetail
 
             Me.Text = DialogsTitle
 
-            ' A disallowed button is registered as along instead of its normal type. Save and
+            ' A disallowed button is registered as Forbidden instead of its normal type. Save and
             ' Cancel below ignore the flags and are always supervised the same way.
             If AllowNew Then
-                cceMasterDetail.AddSupervisedControl(tsbAdd, eEnablingType.n1_n2)
+                cceMasterDetail.AddSupervisedControl(tsbAdd, eEnablingType.Addable)
             Else
-                cceMasterDetail.AddSupervisedControl(tsbAdd, eEnablingType.along)
+                cceMasterDetail.AddSupervisedControl(tsbAdd, eEnablingType.Forbidden)
             End If
 
             If AllowEdit Then
-                cceMasterDetail.AddSupervisedControl(tsbEdit, eEnablingType.n1_n4)
+                cceMasterDetail.AddSupervisedControl(tsbEdit, eEnablingType.Editable)
             Else
-                cceMasterDetail.AddSupervisedControl(tsbEdit, eEnablingType.along)
+                cceMasterDetail.AddSupervisedControl(tsbEdit, eEnablingType.Forbidden)
             End If
 
             If AllowDelete Then
-                cceMasterDetail.AddSupervisedControl(tsbDelete, eEnablingType.n1_n4)
+                cceMasterDetail.AddSupervisedControl(tsbDelete, eEnablingType.Editable)
             Else
-                cceMasterDetail.AddSupervisedControl(tsbDelete, eEnablingType.along)
+                cceMasterDetail.AddSupervisedControl(tsbDelete, eEnablingType.Forbidden)
             End If
 
-            cceMasterDetail.AddSupervisedControl(tsbSave, eEnablingType.n2_n3n5n6)
-            cceMasterDetail.AddSupervisedControl(tsbCancel, eEnablingType.n2_n3n5n6)
+            cceMasterDetail.AddSupervisedControl(tsbSave, eEnablingType.Restrained)
+            cceMasterDetail.AddSupervisedControl(tsbCancel, eEnablingType.Restrained)
 
             If AllowScroll Then
-                cceMasterDetail.AddSupervisedControl(tsbMoveFirst, eEnablingType.n2_n5n6)
-                cceMasterDetail.AddSupervisedControl(tsbMovePrevious, eEnablingType.n2_n5n6)
-                cceMasterDetail.AddSupervisedControl(tsbMoveNext, eEnablingType.n2_n5n6)
-                cceMasterDetail.AddSupervisedControl(tsbMoveLast, eEnablingType.n2_n5n6)
+                cceMasterDetail.AddSupervisedControl(tsbMoveFirst, eEnablingType.Scrollable)
+                cceMasterDetail.AddSupervisedControl(tsbMovePrevious, eEnablingType.Scrollable)
+                cceMasterDetail.AddSupervisedControl(tsbMoveNext, eEnablingType.Scrollable)
+                cceMasterDetail.AddSupervisedControl(tsbMoveLast, eEnablingType.Scrollable)
             Else
-                cceMasterDetail.AddSupervisedControl(tsbMoveFirst, eEnablingType.along)
-                cceMasterDetail.AddSupervisedControl(tsbMovePrevious, eEnablingType.along)
-                cceMasterDetail.AddSupervisedControl(tsbMoveNext, eEnablingType.along)
-                cceMasterDetail.AddSupervisedControl(tsbMoveLast, eEnablingType.along)
+                cceMasterDetail.AddSupervisedControl(tsbMoveFirst, eEnablingType.Forbidden)
+                cceMasterDetail.AddSupervisedControl(tsbMovePrevious, eEnablingType.Forbidden)
+                cceMasterDetail.AddSupervisedControl(tsbMoveNext, eEnablingType.Forbidden)
+                cceMasterDetail.AddSupervisedControl(tsbMoveLast, eEnablingType.Forbidden)
             End If
 
             ' Starts in view state. The first CurrentChanged on an empty source matches the

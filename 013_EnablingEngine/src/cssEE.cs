@@ -7,24 +7,18 @@ namespace Enabling_Engine
   public class cssEE
   {
     /// <summary>
-    /// How a supervised control follows the form's state. frmMasterDetail's names stand for the
-    /// same behaviours as frmMaster's, so they share their values.
+    /// How a supervised control follows the form's state.
     /// </summary>
     public enum eEnablingType
     {
       Forbidden = 0,
-      along = Forbidden,
       Addable = 1,
-      n1_n2 = Addable,
       Editable = 2,
-      n1_n4 = Editable,
       Restrained = 3,
-      n2_n3n5n6 = Restrained,
       OnlyEnabling = Restrained,
       Supervised_SaveCancel = Restrained,
       Supervised_EnableDisable = Restrained,
-      Scrolable = 4,
-      n2_n5n6 = Scrolable,
+      Scrollable = 4,
       Supervised_SearchField = 5
     }
 
@@ -98,7 +92,7 @@ namespace Enabling_Engine
           case eEnablingType.Addable: control.Enabled = !Editing; break;
           case eEnablingType.Editable: control.Enabled = !Editing && current; break;
           case eEnablingType.Restrained: control.Enabled = Editing; break;
-          case eEnablingType.Scrolable: control.Enabled = !Editing && records; break;
+          case eEnablingType.Scrollable: control.Enabled = !Editing && records; break;
           case eEnablingType.Supervised_SearchField: control.Enabled = !Editing; break;
           default: control.Enabled = false; break;
         }
