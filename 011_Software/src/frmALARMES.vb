@@ -105,7 +105,7 @@ Public Class frmALARMES
         AllowEdit = CType(dsMasterDetail.Tables("PRIVILEGIOS").Rows(0).Item("ALTERAR"), Boolean)
         AllowDelete = CType(dsMasterDetail.Tables("PRIVILEGIOS").Rows(0).Item("EXCLUIR"), Boolean)
         ' Scrolling is always allowed, whatever the user's rights.
-        AllowScroll = CType(True, Boolean)
+        AllowScroll = True
         AllowConfirm = CType(dsMasterDetail.Tables("PRIVILEGIOS").Rows(0).Item("CONFIRMAR"), Boolean)
 
     End Sub

@@ -135,7 +135,7 @@ Public Class frmAMC
             TextBox8.Text = dsMain.Tables("LITERAIS").Rows.Find("TextBox8").Item(Language)
 
             'Carregar o Button Assistant
-            ListBox1.Items.Add(dsMain.Tables("LITERAIS").Rows.Find("ListBox1.0").Item(Language).Replace("@TIMEOUT", CType(TextBox1, TextBox).Text))
+            ListBox1.Items.Add(dsMain.Tables("LITERAIS").Rows.Find("ListBox1.0").Item(Language).Replace("@TIMEOUT", TextBox1.Text))
             ' The script starts with one ListBox1.0 line, its @TIMEOUT filled from the default in
             ' TextBox1, and that line is selected.
             ListBox1.SelectedIndex = 0
@@ -184,7 +184,7 @@ Public Class frmAMC
                 DataBits = CType(ComboBox3.SelectedItem, Integer)
                 ' The index order None, Even, Odd must match the order of the ComboBox4 literals.
                 ' The same applies to ComboBox5 below.
-                Select Case CType(ComboBox4, ComboBox).SelectedIndex
+                Select Case ComboBox4.SelectedIndex
                     Case 0 'None
                         Parity = IO.Ports.Parity.None
                     Case 1 'Even
@@ -192,7 +192,7 @@ Public Class frmAMC
                     Case 2 'Odd
                         Parity = IO.Ports.Parity.Odd
                 End Select
-                Select Case CType(ComboBox5, ComboBox).SelectedIndex
+                Select Case ComboBox5.SelectedIndex
                     Case 0 'None
                         StopBits = IO.Ports.StopBits.None
                     Case 1 'One
@@ -315,7 +315,7 @@ Public Class frmAMC
             Bytes = Convert.ToInt32(TextBox8.Text, 16)
 
             'Carregar a lista de comandos
-            Select Case CType(ListBox2, ListBox).SelectedIndex
+            Select Case ListBox2.SelectedIndex
                 Case 0
                     AC.CMD_00(Block)
                 Case 1
@@ -404,7 +404,7 @@ Public Class frmAMC
             'Troca no Banco de Dados a *String* da função
             DBString = DBString.Replace("@PIN", DirectCast(ComboBox7, ComboBox).SelectedItem)
             DBString = DBString.Replace("@STATE", DirectCast(ComboBox8, ComboBox).SelectedItem)
-            DBString = DBString.Replace("@TIMEOUT", CType(TextBox1, TextBox).Text)
+            DBString = DBString.Replace("@TIMEOUT", TextBox1.Text)
 
             'Adiciona na coleção de funções
             ListBox1.Items.Add(DBString)
@@ -830,7 +830,7 @@ Public Class frmAMC
         ' Sets which fields the chosen script function takes. Indexes 0 and 3 take only the
         ' timeout. Index 1 takes pin and state and clears TextBox1, so an @TIMEOUT placeholder
         ' would become empty. Index 2 takes pin, state and timeout.
-        Select Case CType(ComboBox6, ComboBox).SelectedIndex
+        Select Case ComboBox6.SelectedIndex
             Case 0
                 ComboBox7.SelectedIndex = -1
                 ComboBox8.SelectedIndex = -1
@@ -970,12 +970,10 @@ Public Class frmAMC
     ''' </summary>
     Private Function ByteArrayToHexString(ByVal ByteArray() As Byte) As String
         Dim HexString As String = Nothing
-        Dim HexPiece As String = Nothing
 
         For N = 0 To ByteArray.Length - 1
-            HexPiece = HexPiece & New String("0", 2 - Hex(ByteArray(N)).Length) + Hex(ByteArray(N))
+            HexString = HexString & New String("0", 2 - Hex(ByteArray(N)).Length) + Hex(ByteArray(N))
         Next
-        HexString = HexPiece
 
         'Retornar a String Convertida
         Return HexString
@@ -986,7 +984,6 @@ Public Class frmAMC
     ''' gives {&amp;HAB}. A string shorter than two characters returns Nothing.
     ''' </summary>
     Private Function HexStringToByteArray(ByVal HexString As String) As Byte()
-        Dim HexPiece As Byte() = Nothing
         Dim ByteArray As Byte() = Nothing
 
         For N = 0 To (HexString.Length \ 2) - 1
@@ -997,10 +994,9 @@ Public Class frmAMC
             End If
             ByteArray(ByteArray.Length - 1) = Convert.ToInt32(Mid(HexString, N * 2 + 1, 2), 16)
         Next
-        HexPiece = ByteArray
 
         'Retornar o Array Convertido
-        Return HexPiece
+        Return ByteArray
     End Function
 
     ''' <summary>

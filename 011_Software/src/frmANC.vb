@@ -415,7 +415,7 @@ Public Class frmANC
             ' Empty or non-numeric text and values outside 1 to 99999 restore the default literal.
             If Not IsNumeric(sender.Text) Then
                 Flg = True
-            ElseIf sender Is TextBox1 And (CType(sender.Text, Single) < CType(1, Single) Or CType(sender.Text, Single) > CType(99999, Single)) Then
+            ElseIf sender Is TextBox1 And (CSng(sender.Text) < 1 Or CSng(sender.Text) > 99999) Then
                 Flg = True
             End If
             If sender Is TextBox1 And Flg Then sender.Text = dsMain.Tables("LITERAIS").Rows.Find("TextBox1").Item(Language)
@@ -450,19 +450,19 @@ Public Class frmANC
                 Flg = True
             ElseIf sender.text = "" Then
                 Flg = True
-            ElseIf sender Is TextBox2 And (System.Convert.ToInt32(CType(sender.Text, String), 16) < CType(0, Byte) Or System.Convert.ToInt32(CType(sender.Text, String), 16) > CType(31, Byte)) Then
+            ElseIf sender Is TextBox2 And (System.Convert.ToInt32(CStr(sender.Text), 16) < 0 Or System.Convert.ToInt32(CStr(sender.Text), 16) > 31) Then
                 Flg = True
-            ElseIf sender Is TextBox3 And (System.Convert.ToInt32(CType(sender.Text, String), 16) < CType(0, Byte) Or System.Convert.ToInt32(CType(sender.Text, String), 16) > CType(11, Byte)) Then
+            ElseIf sender Is TextBox3 And (System.Convert.ToInt32(CStr(sender.Text), 16) < 0 Or System.Convert.ToInt32(CStr(sender.Text), 16) > 11) Then
                 Flg = True
-            ElseIf sender Is TextBox4 And (System.Convert.ToInt32(CType(sender.Text, String), 16) < CType(0, Byte) Or System.Convert.ToInt32(CType(sender.Text, String), 16) > CType(7, Byte)) Then
+            ElseIf sender Is TextBox4 And (System.Convert.ToInt32(CStr(sender.Text), 16) < 0 Or System.Convert.ToInt32(CStr(sender.Text), 16) > 7) Then
                 Flg = True
-            ElseIf sender Is TextBox5 And (System.Convert.ToInt32(CType(sender.Text, String), 16) < CType(0, Byte) Or System.Convert.ToInt32(CType(sender.Text, String), 16) > CType(255, Byte)) Then
+            ElseIf sender Is TextBox5 And (System.Convert.ToInt32(CStr(sender.Text), 16) < 0 Or System.Convert.ToInt32(CStr(sender.Text), 16) > 255) Then
                 Flg = True
-            ElseIf sender Is TextBox6 And (System.Convert.ToInt32(CType(sender.Text, String), 16) < CType(0, Byte) Or System.Convert.ToInt32(CType(sender.Text, String), 16) > CType(255, Byte)) Then
+            ElseIf sender Is TextBox6 And (System.Convert.ToInt32(CStr(sender.Text), 16) < 0 Or System.Convert.ToInt32(CStr(sender.Text), 16) > 255) Then
                 Flg = True
-            ElseIf sender Is TextBox7 And (System.Convert.ToInt32(CType(sender.Text, String), 16) < CType(0, Byte) Or System.Convert.ToInt32(CType(sender.Text, String), 16) > CType(63, Byte)) Then
+            ElseIf sender Is TextBox7 And (System.Convert.ToInt32(CStr(sender.Text), 16) < 0 Or System.Convert.ToInt32(CStr(sender.Text), 16) > 63) Then
                 Flg = True
-            ElseIf sender Is TextBox8 And (System.Convert.ToInt32(CType(sender.Text, String), 16) < CType(0, Byte) Or System.Convert.ToInt32(CType(sender.Text, String), 16) > 2047) Then
+            ElseIf sender Is TextBox8 And (System.Convert.ToInt32(CStr(sender.Text), 16) < 0 Or System.Convert.ToInt32(CStr(sender.Text), 16) > 2047) Then
                 Flg = True
             End If
             If sender Is TextBox2 And Flg Then
@@ -756,25 +756,23 @@ Public Class frmANC
 
     ' Convert Byte Array to string representing a hex value
     Private Function ByteArrayToHexString(ByVal ByteArray() As Byte) As String
-        Dim Str1 As String = Nothing, Str2 As String = Nothing
+        Dim HexString As String = Nothing
         For C2 As Integer = 0 To ByteArray.Length - 1
             ' Hex drops leading zeros, so each byte is left-padded to two digits: &H0A gives "A",
             ' which becomes "0A". An empty array returns Nothing, which prints as nothing after
             ' "0x".
-            Str2 = Str2 & New String("0", 2 - Hex(ByteArray(C2)).Length) & Hex(ByteArray(C2))
+            HexString = HexString & New String("0", 2 - Hex(ByteArray(C2)).Length) & Hex(ByteArray(C2))
         Next
-        Str1 = Str2
-        Return Str1
+        Return HexString
     End Function
 
     ' Convert string representing a hex value in Byte array
     Private Function HexStringToByteArray(ByVal HexString As String) As Byte()
-        Dim ByteArray() As Byte = Nothing, ByteArray1() As Byte = Nothing
+        Dim ByteArray() As Byte = Nothing
         For C2 As Integer = 0 To HexString.Length \ 2 - 1
-            If ByteArray1 Is Nothing Then ReDim ByteArray1(0) Else ReDim Preserve ByteArray1(ByteArray1.Length)
-            ByteArray1(ByteArray1.Length - 1) = Convert.ToInt32(Mid(HexString, C2 * 2 + 1, 2), 16)
+            If ByteArray Is Nothing Then ReDim ByteArray(0) Else ReDim Preserve ByteArray(ByteArray.Length)
+            ByteArray(ByteArray.Length - 1) = Convert.ToInt32(Mid(HexString, C2 * 2 + 1, 2), 16)
         Next
-        ByteArray = ByteArray1
         Return ByteArray
     End Function
 

@@ -1,14 +1,12 @@
 Imports Graphic_Interface
 Imports Control_Engine
-Imports Software.cssCSF
-Imports SolreLix.cssCMD
 Imports FenvaRio.cssACM
 
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
-#Region " PARTE 1/6 - DECLARAÇÕES "
+#Region " DECLARAÇÕES "
 
     'ENGENHARIAS
     Dim WithEvents Supervisory As New cssGI.cssSupervisory

@@ -352,7 +352,7 @@ Public Class frmMaster
 
     Protected Sub CatchException(ByVal ex As Exception, ByVal Message As String)
         ' The context text and the exception message go on separate lines, joined by CR LF.
-        Try : MsgBox(Message + Chr(13) + Chr(10) + ex.Message, MsgBoxStyle.Critical, Me.DialogsTitle) : Catch : End Try
+        Try : MsgBox(Message + vbCrLf + ex.Message, MsgBoxStyle.Critical, Me.DialogsTitle) : Catch : End Try
     End Sub
 
 #End Region

@@ -5,7 +5,6 @@ Imports SolreLix
 Imports Graphic_Interface
 Imports Graphic_Interface.cssGI
 Imports Control_Engine.cssCE
-Imports Control_Engine.cssCE.cssAnnouncerSpot.cssAnnouncerCommands
 Imports Enabling_Engine.cssEE
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form

@@ -113,7 +113,7 @@ Partial Public Class frmMain
         ' Packs announcer into bits 16-23, alarm into bits 8-15 and logical state into bits 0-7.
         ' For example, announcer 3, alarm 5, state 1 gives &H30501 (197889). Each value fits its
         ' byte, so fields never overlap.
-        Dim pParam As Integer = (CInt(Announcer) << 16) Or (CInt(Alarm) << 8) Or (CInt(LogicalState) << 0)
+        Dim pParam As Integer = (CInt(Announcer) << 16) Or (CInt(Alarm) << 8) Or CInt(LogicalState)
         Dim pResult As Integer = 0
         ' The packed value goes in wParam and lParam is always 0. If no window has this exact
         ' title, the message is dropped without error.
