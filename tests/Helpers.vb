@@ -17,7 +17,7 @@ Public Module Helpers
         Dim Folder As String = Path.Combine(Path.GetTempPath(), "sw-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(Folder)
         ' Made from the seed data, as the build makes bin/Software.db.
-        Dim Maker As Process = Process.Start(New ProcessStartInfo("sh", String.Format("-c ""sqlite3 '{0}' < '{1}'""", Path.Combine(Folder, "Software.db"), Path.Combine(BinFolder, "..", "011_Software", "src", "Software.sql"))) With {.UseShellExecute = False})
+        Dim Maker As Process = Process.Start(New ProcessStartInfo("sh", String.Format("-c ""sqlite3 '{0}' < '{1}'""", Path.Combine(Folder, "Software.db"), Path.Combine(BinFolder, "..", "Software", "Software.sql"))) With {.UseShellExecute = False})
         Maker.WaitForExit()
         AppDomain.CurrentDomain.SetData("DataDirectory", Folder & Path.DirectorySeparatorChar)
         ' The runner's process reads no settings of the program's own config file, so the
