@@ -74,7 +74,7 @@ Public Class cssCI : Implements ifcCI : Implements IDisposable
         End Try
     End Sub
 
-    Private Sub DataTimeout_Elapsed(ByVal source As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles ComTimeout.Elapsed
+    Private Sub ComTimeout_Elapsed(ByVal source As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles ComTimeout.Elapsed
         Try
             ComTimeout.Stop()
             ' If the data was read just before the timer fired, ReadLength is already 0 and
@@ -85,7 +85,7 @@ Public Class cssCI : Implements ifcCI : Implements IDisposable
             ' OnException.
             Throw New Exception("Timeout reading serial port.")
         Catch ex As Exception
-            RaiseEvent OnException(SerialPort.PortName, New Exception("Class cssCI: Sub DataTimeout_Elapsed" & vbCrLf & ex.Message))
+            RaiseEvent OnException(SerialPort.PortName, New Exception("Class cssCI: Sub ComTimeout_Elapsed" & vbCrLf & ex.Message))
         End Try
     End Sub
 
