@@ -270,35 +270,35 @@ Public Class frmMaster
     ''' <summary>
     ''' Moving raises CurrentChanged, which refreshes the counters and the button states.
     ''' </summary>
-    Protected Sub tslMoveFirst_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbMoveFirst.Click
+    Protected Sub tsbMoveFirst_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbMoveFirst.Click
         Try
             bsMaster.MoveFirst()
         Catch ex As Exception
-            CatchException(ex, "Class frmMaster: Sub tslMoveFirst_Click")
+            CatchException(ex, "Class frmMaster: Sub tsbMoveFirst_Click")
         End Try
     End Sub
 
-    Protected Sub tslMovePrevious_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbMovePrevious.Click
+    Protected Sub tsbMovePrevious_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbMovePrevious.Click
         Try
             bsMaster.MovePrevious()
         Catch ex As Exception
-            CatchException(ex, "Class frmMaster: Sub tslMovePrevious_Click")
+            CatchException(ex, "Class frmMaster: Sub tsbMovePrevious_Click")
         End Try
     End Sub
 
-    Protected Sub tslMoveNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbMoveNext.Click
+    Protected Sub tsbMoveNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbMoveNext.Click
         Try
             bsMaster.MoveNext()
         Catch ex As Exception
-            CatchException(ex, "Class frmMaster: Sub tslMoveNext_Click")
+            CatchException(ex, "Class frmMaster: Sub tsbMoveNext_Click")
         End Try
     End Sub
 
-    Protected Sub tslMoveLast_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbMoveLast.Click
+    Protected Sub tsbMoveLast_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbMoveLast.Click
         Try
             bsMaster.MoveLast()
         Catch ex As Exception
-            CatchException(ex, "Class frmMaster: Sub tslMoveLast_Click")
+            CatchException(ex, "Class frmMaster: Sub tsbMoveLast_Click")
         End Try
     End Sub
 

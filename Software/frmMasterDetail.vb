@@ -370,37 +370,37 @@ Public Class frmMasterDetail
         End Try
     End Sub
 
-    Protected Sub tslMoveFirst_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbMoveFirst.Click
+    Protected Sub tsbMoveFirst_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbMoveFirst.Click
         Try
             ' Navigation moves only the detail source. Master position changes come from
             ' elsewhere.
             bsDetail.MoveFirst()
         Catch ex As Exception
-            CatchException(ex, "Class frmMasterDetail: Sub tslMoveFirst_Click")
+            CatchException(ex, "Class frmMasterDetail: Sub tsbMoveFirst_Click")
         End Try
     End Sub
 
-    Protected Sub tslMovePrevious_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbMovePrevious.Click
+    Protected Sub tsbMovePrevious_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbMovePrevious.Click
         Try
             bsDetail.MovePrevious()
         Catch ex As Exception
-            CatchException(ex, "Class frmMasterDetail: Sub tslMovePrevious_Click")
+            CatchException(ex, "Class frmMasterDetail: Sub tsbMovePrevious_Click")
         End Try
     End Sub
 
-    Protected Sub tslMoveNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbMoveNext.Click
+    Protected Sub tsbMoveNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbMoveNext.Click
         Try
             bsDetail.MoveNext()
         Catch ex As Exception
-            CatchException(ex, "Class frmMasterDetail: Sub tslMoveNext_Click")
+            CatchException(ex, "Class frmMasterDetail: Sub tsbMoveNext_Click")
         End Try
     End Sub
 
-    Protected Sub tslMoveLast_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbMoveLast.Click
+    Protected Sub tsbMoveLast_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbMoveLast.Click
         Try
             bsDetail.MoveLast()
         Catch ex As Exception
-            CatchException(ex, "Class frmMasterDetail: Sub tslMoveLast_Click")
+            CatchException(ex, "Class frmMasterDetail: Sub tsbMoveLast_Click")
         End Try
     End Sub
 
