@@ -454,10 +454,10 @@ Public Class frmRELOGIO
                 ' minute and second, all in BCD. The year is two-digit, so BCD &H24 becomes 2024.
                 ' Byte 9 is masked with &H7F because its bit 7 carries the oscillator flag that is
                 ' read next.
-                DateTimePicker1.Value = New Date(2000 + Me.BCDToInt(Buffer(3)), Me.BCDToInt(Buffer(4)), Me.BCDToInt(Buffer(5)), Me.BCDToInt(Buffer(7)), Me.BCDToInt(Buffer(8)), Me.BCDToInt(Buffer(9) And &H7FI))
+                DateTimePicker1.Value = New Date(2000 + Me.BCDToInt(Buffer(3)), Me.BCDToInt(Buffer(4)), Me.BCDToInt(Buffer(5)), Me.BCDToInt(Buffer(7)), Me.BCDToInt(Buffer(8)), Me.BCDToInt(Buffer(9) And &H7F))
 
                 ' CTRL -> Bit D7
-                If (Buffer(9) And &H80I) = 0 Then
+                If (Buffer(9) And &H80) = 0 Then
                     ' A clear bit 7 selects index 0. ToolStripButton2 sends index 0 as
                     ' eOscillator.Enabled, so reading and writing use the same mapping.
                     ComboBox2.SelectedIndex = 0
@@ -466,7 +466,7 @@ Public Class frmRELOGIO
                 End If
 
                 ' CTRL > BIT D5
-                If (Buffer(10) And &H20I) = 0 Then
+                If (Buffer(10) And &H20) = 0 Then
                     ' Bit 5 of byte 10 is the same bit that ToolStripButton2 sets with CTRL = 32
                     ' (&H20).
                     ComboBox3.SelectedIndex = 0
@@ -475,7 +475,7 @@ Public Class frmRELOGIO
                 End If
 
                 ' CTRL > BIT D4 ~ D0
-                TextBox1.Text = (Buffer(10) And &H1FI).ToString
+                TextBox1.Text = (Buffer(10) And &H1F).ToString
             End If
 
         Catch Excp As Exception
@@ -648,10 +648,7 @@ Public Class frmRELOGIO
     '''******************************************************************************
     Private Function MessageBoxTitle1() As String
 
-        Dim StrTmp As String
-        StrTmp = Me.dsMain.Tables("LITERAIS").Rows.Find("MessageBoxTitle1").Item(Language)
-
-        Return StrTmp
+        Return Me.dsMain.Tables("LITERAIS").Rows.Find("MessageBoxTitle1").Item(Language)
     End Function
 
     '''******************************************************************************
@@ -661,10 +658,7 @@ Public Class frmRELOGIO
     '''******************************************************************************
     Private Function MessageBoxTitle2() As String
 
-        Dim StrTmp As String
-        StrTmp = Me.dsMain.Tables("LITERAIS").Rows.Find("MessageBoxTitle2").Item(Language)
-
-        Return StrTmp
+        Return Me.dsMain.Tables("LITERAIS").Rows.Find("MessageBoxTitle2").Item(Language)
     End Function
 
     '''******************************************************************************
@@ -673,11 +667,8 @@ Public Class frmRELOGIO
     '''</summary>
     '''******************************************************************************
     Private Function MessageBoxText1() As String
-        Dim StrTmp As String
 
-        StrTmp = Me.dsMain.Tables("LITERAIS").Rows.Find("MessageBoxText1").Item(Language)
-
-        Return StrTmp
+        Return Me.dsMain.Tables("LITERAIS").Rows.Find("MessageBoxText1").Item(Language)
     End Function
 
     '''******************************************************************************
@@ -686,11 +677,8 @@ Public Class frmRELOGIO
     '''</summary>
     '''******************************************************************************
     Private Function MessageBoxText2() As String
-        Dim StrTmp As String
 
-        StrTmp = Me.dsMain.Tables("LITERAIS").Rows.Find("MessageBoxText2").Item(Language)
-
-        Return StrTmp
+        Return Me.dsMain.Tables("LITERAIS").Rows.Find("MessageBoxText2").Item(Language)
     End Function
 
     '''******************************************************************************
@@ -699,11 +687,8 @@ Public Class frmRELOGIO
     '''</summary>
     '''******************************************************************************
     Private Function MessageBoxText3() As String
-        Dim StrTmp As String
 
-        StrTmp = Me.dsMain.Tables("LITERAIS").Rows.Find("MessageBoxText3").Item(Language)
-
-        Return StrTmp
+        Return Me.dsMain.Tables("LITERAIS").Rows.Find("MessageBoxText3").Item(Language)
     End Function
 
     '''******************************************************************************
@@ -712,11 +697,8 @@ Public Class frmRELOGIO
     '''</summary>
     '''******************************************************************************
     Private Function MessageBoxText4() As String
-        Dim StrTmp As String
 
-        StrTmp = Me.dsMain.Tables("LITERAIS").Rows.Find("MessageBoxText4").Item(Language)
-
-        Return StrTmp
+        Return Me.dsMain.Tables("LITERAIS").Rows.Find("MessageBoxText4").Item(Language)
     End Function
 
     '''******************************************************************************
@@ -728,7 +710,7 @@ Public Class frmRELOGIO
     Private Function BCDToInt(ByVal BCD As Byte) As Integer
         ' Packed BCD: the high nibble is the tens digit and the low nibble is the units digit. For
         ' example, &H59 gives 5 * 10 + 9 = 59. Nibbles above 9 are not checked.
-        BCDToInt = CInt(CInt((BCD And &HF0I) >> 4) * 10I + CInt(BCD And &HFI))
+        BCDToInt = ((BCD And &HF0) >> 4) * 10 + (BCD And &HF)
     End Function
 
 #End Region
