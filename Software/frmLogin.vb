@@ -11,6 +11,9 @@ Public Class frmLogin
 #Region "Procedimentos para Inicialização do Form"
     Private Sub frmLogin_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
+            ' Under Mono, ShowInTaskbar = False below recreates the window and raises Load again:
+            ' the auto start has already run.
+            If Not Me.ShowInTaskbar Then Exit Sub
             'Conecta com o Banco de Dados
             cdbiMain = New cssDI(sttMain.Default.Default_ConnectionString)
             InitConfigDatabase()

@@ -12,6 +12,8 @@ Public Class StartTests
             Using Panel As New PanelStandIn("native")
                 Execute(Database, "UPDATE T011_CONFIGURACOES SET T011_S_AUTO_START = 1, T011_S_LANGUAGE = '1'")
                 Execute(Database, "UPDATE T006_INTERFACES SET T006_S_PORT = '" & Panel.PortName & "'")
+                Dim Exceptions As String = Path.Combine(Environment.CurrentDirectory, "Exception.txt")
+                If File.Exists(Exceptions) Then File.Delete(Exceptions)
                 Dim Login As New frmLogin
                 Using D As New Dialogs
                     Login.Show()
@@ -24,6 +26,11 @@ Public Class StartTests
                     Assert.Equal("ESPANHOL", Main.Language)
                     Assert.True(Field(Of Boolean)(Main, "Running"))
                     Assert.Equal(0.0, Login.Opacity)
+                    ' One link polls the port: both announcers come online and no read fails.
+                    Dim Online As Color = Color.FromArgb(255, 128, 255, 128)
+                    Assert.True(WaitUntil(Function() Field(Of Panel)(Main, "Panel1").Controls.Cast(Of Control)().Count(Function(c) c.Visible AndAlso c.BackColor = Online) = 2))
+                    Pump(3)
+                    Assert.False(File.Exists(Exceptions))
                 Finally
                     Field(Of ToolStripMenuItem)(Main, "ToolStripMenuItem3_2").PerformClick()
                 End Try
