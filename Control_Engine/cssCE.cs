@@ -195,6 +195,7 @@ namespace Control_Engine
                     System.Windows.Forms.Binding BindCheckBox = new System.Windows.Forms.Binding("CheckState", Binding, Member);
                     BindCheckBox.Format += OnCheckBoxBindingFormat;
                     BindCheckBox.Parse += OnCheckBoxBindingParse;
+                    BindCheckBox.DataSourceUpdateMode = System.Windows.Forms.DataSourceUpdateMode.OnPropertyChanged;
                     Control.DataBindings.Clear();
                     Control.DataBindings.Add(BindCheckBox);
                     // If the binding is not yet active, the box is set to Indeterminate, the state

@@ -73,8 +73,14 @@ Public Class SetupTests
                                                       Click(F, "tsbMoveFirst")
                                                       Click(F, "tsbEdit")
                                                       FindControl(Of TextBox)(F, "TextBox2").Text = "Descartado"
+                                                      FindControl(Of CheckBox)(F, "CheckBox1").CheckState = CheckState.Unchecked
                                                       Click(F, "tsbCancel")
                                                       Assert.Equal("Anunciador 01", FindControl(Of TextBox)(F, "TextBox2").Text)
+                                                      Assert.True(FindControl(Of CheckBox)(F, "CheckBox1").Checked)
+                                                      ' Unticked and saved with no other click.
+                                                      Click(F, "tsbEdit")
+                                                      FindControl(Of CheckBox)(F, "CheckBox1").CheckState = CheckState.Unchecked
+                                                      Click(F, "tsbSave")
 
                                                       Click(F, "tsbMoveNext")
                                                       Click(F, "tsbDelete")
@@ -90,7 +96,7 @@ Public Class SetupTests
                Dim Rows As DataTable = Query(Database, "SELECT * FROM T007_ANUNCIADORES ORDER BY T007_I_CODIGO")
                Assert.Equal({1L, 3L}, Rows.Rows.Cast(Of DataRow)().Select(Function(r) CLng(r("T007_I_CODIGO"))).ToArray())
                Assert.Equal("Subestação", Rows.Rows(1)("T007_S_NOME"))
-               Assert.Equal(True, Rows.Rows(1)("T007_B_SUPERVISIONAR"))
+               Assert.Equal({False, True}, Rows.Rows.Cast(Of DataRow)().Select(Function(r) CBool(r("T007_B_SUPERVISIONAR"))).ToArray())
            End Sub)
     End Sub
 
