@@ -211,9 +211,11 @@ Public Class frmMasterDetail
             If AllowAdd Then cceMasterDetail.EnablingEngine.Add(Me, bsDetail)
             If AllowAdd Then RaiseEvent OnAdded()
         Catch ex As Exception
-            ' Returns the toolbar to view state if adding failed, and ignores a failure in
-            ' doing so.
+            ' Drops the row that AddNew left pending (through the binding source, so that no later
+            ' Cancelar takes another row for it) and returns the toolbar to view state if adding
+            ' failed, and ignores a failure in doing so.
             Try
+                If bsDetail.Current IsNot Nothing AndAlso bsDetail.Current.IsNew Then DirectCast(bsDetail, System.ComponentModel.ICancelAddNew).CancelNew(bsDetail.Position)
                 cceMasterDetail.EnablingEngine.View(Me, bsDetail)
             Catch
             End Try

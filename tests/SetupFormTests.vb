@@ -71,11 +71,20 @@ Public Class SetupFormTests
                    Assert.True(WaitUntil(Function() Master.Count = 0 AndAlso Detail.Count = 0, 5))
                    Application.DoEvents()
                    Assert.False(Field(Of ToolStripItem)(Alarms, "tsbEdit").Enabled)
+                   ' Incluir fails with no announcer, leaves no row pending, and a later Cancelar keeps
+                   ' every alarm.
+                   Click(Alarms, "tsbAdd")
+                   Assert.Contains("tsbAdd_Click", D.Messages.Single())
+                   D.Messages.Clear()
+                   Assert.False(Field(Of ToolStripItem)(Alarms, "tsbEdit").Enabled)
 
                    ' The alarm filter, with the last alarm of announcer 1 current.
                    FindControl(Of TextBox)(Alarms, "TextBox2").Text = ""
                    Assert.True(WaitUntil(Function() Master.Count = 3, 5))
                    Master.Position = 0
+                   Click(Alarms, "tsbEdit")
+                   Click(Alarms, "tsbCancel")
+                   Assert.Equal(193, Query(Database, "SELECT * FROM T008_ALARMES").Rows.Count)
                    Click(Alarms, "tsbMoveLast")
                    FindControl(Of TextBox)(Alarms, "TextBox6").Text = "Alarme 1"
                    Assert.True(WaitUntil(Function() Detail.Count = 10, 5))
