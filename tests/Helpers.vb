@@ -12,6 +12,14 @@ Public Module Helpers
 
     Public ReadOnly BinFolder As String = AppDomain.CurrentDomain.BaseDirectory
 
+    ''' <summary>The colour of an announcer's tile while it answers with no alarm.</summary>
+    Public ReadOnly Online As Color = Color.FromArgb(255, 128, 255, 128)
+
+    ''' <summary>The announcer tiles that the main window shows.</summary>
+    Public Function Tiles(ByVal Main As Software.frmMain) As List(Of Control)
+        Return Field(Of Panel)(Main, "Panel1").Controls.Cast(Of Control)().Where(Function(c) c.Visible).ToList()
+    End Function
+
     ''' <summary>Points the program's connection string at a fresh copy of the seed database.</summary>
     Public Function FreshDatabase() As String
         Dim Folder As String = Path.Combine(Path.GetTempPath(), "sw-" & Guid.NewGuid().ToString("N"))

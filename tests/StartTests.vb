@@ -27,8 +27,7 @@ Public Class StartTests
                     Assert.True(Field(Of Boolean)(Main, "Running"))
                     Assert.Equal(0.0, Login.Opacity)
                     ' One link polls the port: both announcers come online and no read fails.
-                    Dim Online As Color = Color.FromArgb(255, 128, 255, 128)
-                    Assert.True(WaitUntil(Function() Field(Of Panel)(Main, "Panel1").Controls.Cast(Of Control)().Count(Function(c) c.Visible AndAlso c.BackColor = Online) = 2))
+                    Assert.True(WaitUntil(Function() Tiles(Main).Where(Function(t) t.BackColor = Online).Count() = 2))
                     Pump(3)
                     Assert.False(File.Exists(Exceptions))
                 Finally

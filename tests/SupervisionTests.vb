@@ -5,12 +5,7 @@ Public Class SupervisionTests
 
     Private ReadOnly Database As String = FreshDatabase()
 
-    Private Shared ReadOnly Online As Color = Color.FromArgb(255, 128, 255, 128)
     Private Shared ReadOnly Alarmed As Color = Color.FromArgb(255, 255, 128, 128)
-
-    Private Function Tiles(ByVal Main As frmMain) As List(Of Control)
-        Return Field(Of Panel)(Main, "Panel1").Controls.Cast(Of Control)().Where(Function(c) c.Visible).ToList()
-    End Function
 
     <Theory>
     <InlineData("native", 0)>
